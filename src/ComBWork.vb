@@ -1,0 +1,53 @@
+''' <summary>
+''' Members take implicit values 0 to 6 in declaration order, so reordering them changes those
+''' values.
+''' </summary>
+Friend Enum Bend
+    sleep
+    shutdown
+    reboot
+    logoff
+    non    'Dlg_logoffで再選択の場合に使う
+    AppEnd
+    Vup
+End Enum
+
+Friend Enum WCStat
+    non
+    Pre
+    chk
+    Cr
+    cpy
+    Mv
+    Rn
+    del
+    Err
+    War
+    info
+End Enum
+
+Friend Enum BWStat
+    Non
+    Suc
+    Can
+    Err
+End Enum
+
+Friend Enum BWPhase
+    ABoot
+    DD
+    Auto
+    Full
+    Ma
+    DV
+    DE
+    Mi_pre
+    Mi_nx
+End Enum
+
+Friend Enum BFStat
+    Actv
+    Non
+    UnMach_Usr
+    UnMach_Root
+End Enum
