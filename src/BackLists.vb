@@ -1,18 +1,6 @@
 Option Compare Text
 
 ''' <summary>
-''' Action for files still waiting at exit: qry asks, log quits and records their names, bup
-''' backs them up before quitting.
-''' </summary>
-Friend Enum WendMode
-
-    qry
-    log
-    bup
-
-End Enum
-
-''' <summary>
 ''' List row for one backup set. Edits go to sf_, taken from sfinf.Copy at construction, and mf
 ''' marks unsaved edits until sfSV. Subitem columns are 1 BFAuth, 2 SubF, 3 SysF, 4 HidF, 5
 ''' filter, 6 exclusions, 7 SK, 8 DE and 9 ID.
