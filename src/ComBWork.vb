@@ -24,6 +24,9 @@ Friend Enum WCStat
     Err
     War
     info
+    ' Suc and Flt share existing values: O_bgi draws one of its 11 frames (0-10) by CInt(WCStat).
+    Suc = info
+    Flt = War
 End Enum
 
 Friend Enum BWStat

@@ -614,6 +614,14 @@ NXF:
 
     End Sub
 
+    ''' <summary>
+    ''' Joined in New. A left press marks where a drag may start; LV_MouseMove starts it once the
+    ''' pointer moves away.
+    ''' </summary>
+    Private Sub LV_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        If e.Button = MouseButtons.Left Then dpt = e.Location
+    End Sub
+
     Private Sub LV_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LV.MouseUp
         dpt = Point.Empty
     End Sub

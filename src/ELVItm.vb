@@ -9,8 +9,8 @@ Friend Class ELVItm
         ID = i
         EL = errlog
         ' The image index is the numeric Jstatus value, so the image list order must follow the
-        ' enum order.
-        Me.ImageIndex = CInt(errlog.Status)
+        ' enum order. Records converted from old logs take the error and info images.
+        Me.ImageIndex = CInt(If(errlog.Status = Jstatus.Err2, Jstatus.Err, If(errlog.Status = Jstatus.End1, Jstatus.Info, errlog.Status)))
         Me.SubItems.Add(Rep(EL.Job, "バックアップ", " "))
         Dim v As String = EL.GetValue("処理結果")
         ' Records without a result row show their message instead.

@@ -49,6 +49,11 @@ Friend Class IcnLst
             Return IcnKeyGet(fl)
         End Get
     End Property
+    Public ReadOnly Property Item(fl As String) As String
+        Get
+            Return KeyGet(fl)
+        End Get
+    End Property
 
     ''' <summary>
     ''' KEY取得

@@ -10,4 +10,7 @@ Public Enum Jstatus
     <XmlEnum("成功(警告)")> Wrr
     <XmlEnum("情報")> Info
     <XmlEnum("キャンセル")> Can
+    ' Records converted from old logs (VupFrm.nLogItm): Err2 from an entry marked as log, End1 from any other.
+    <XmlEnum("旧エラー")> Err2
+    <XmlEnum("旧記録")> End1
 End Enum

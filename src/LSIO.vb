@@ -537,7 +537,7 @@ NxFe:
         Catch ex As Exception
             Throw New Exception("フォルダ作成で例外が発生しました。" & bfl & " の親フォルダ作成" & vbCrLf & ex.ToString())
         End Try
-        If CopyFileEx(afl, bfl, AddressOf CPr, IntPtr.Zero, False, CpyFlgs.NON) Then Return True
+        If CopyFileEx(afl, bfl, CPr, IntPtr.Zero, False, CpyFlgs.NON) Then Return True
         Dim i As Integer = Marshal.GetHRForLastWin32Error
         Select Case i
             Case COR_E_DIRECTORYNOTFOUND, COR_E_FILENOTFOUND, STG_E_PATHNOTFOUND, COR_E_EPATHDENYED, COR_E_PATHTOOLONG
@@ -557,7 +557,7 @@ NxFe:
         ' Pending window messages are processed here, so UI code can run again before the move
         ' starts.
         System.Windows.Forms.Application.DoEvents()
-        If MoveFileWithProgress(aps, bps, AddressOf CPr, IntPtr.Zero, 9) Then Return True
+        If MoveFileWithProgress(aps, bps, CPr, IntPtr.Zero, 9) Then Return True
         Dim i As Integer = Marshal.GetHRForLastWin32Error
         Select Case i
             Case COR_E_DIRECTORYNOTFOUND, COR_E_FILENOTFOUND, STG_E_PATHNOTFOUND

@@ -29,7 +29,7 @@ Public Class LogItm
         If IsNull(tr) = False Then RwADD("場所", tr)
         If IsNull(tp) = False Then RwADD("エラータイプ", tp)
     End Sub
-    Sub New(ex As Exception, ttle As String, msg As String, ed As String, tr As String)
+    Sub New(ex As Exception, ttle As String, msg As String, ed As String, Optional tr As String = "")
         Status = Jstatus.Err
         SDate = Now
         Job = ttle
@@ -73,6 +73,8 @@ Public Class LogItm
                 Case Jstatus.Suc : Return "成功　"
                 Case Jstatus.Info : Return "情報　"
                 Case Jstatus.Wrr : Return "警告　"
+                Case Jstatus.Err2 : Return "異常(旧)　"
+                Case Jstatus.End1 : Return "記録(旧)　"
                 Case Else : Return "なし　"
             End Select
         End Get
@@ -81,7 +83,7 @@ Public Class LogItm
         Get
             ' Error records show the location row. Other records show the status label above the
             ' result row.
-            If Status = Jstatus.Err Then Return JVal("場所")
+            If Status = Jstatus.Err OrElse Status = Jstatus.Err2 Then Return JVal("場所")
             Return LStatus & vbNewLine & JVal("処理結果")
         End Get
     End Property

@@ -95,7 +95,7 @@ Partial Friend Class LogItmView
         ' In a custom format, "/" is replaced by the culture's date separator.
         Me.Text = e.Job & e.SDate.ToString(" yyyy/MM/dd HH:mm:ss ", System.Globalization.CultureInfo.CurrentCulture) & e.LStatus
         Select Case e.Status
-            Case Jstatus.Err
+            Case Jstatus.Err, Jstatus.Err2
                 Me.Icon = My.Resources.lg_e : MLbl.Text = "エラー発生時の情報です。"
             Case Jstatus.Suc
                 Me.Icon = My.Resources.lg_s : MLbl.Text = "成功で終了しました。"

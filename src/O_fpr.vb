@@ -1,4 +1,21 @@
 Public Class O_fpr
+    Public Sub New()
+        '初期化処理
+        MyBase.New()
+        InitializeComponent()
+        MyBase.SetStyle(ControlStyles.OptimizedDoubleBuffer, True)
+        SetStyle(ControlStyles.AllPaintingInWmPaint, True)
+        ' b is the empty file drawn whole; f fills frct, which R sizes from the bottom up.
+        b = My.Resources.FileHide
+        f = My.Resources.FilePrg
+        frct = New Rectangle(0, 100, 80, 0)
+        ' The total size sits at the top, the done size in the middle.
+        trct = New Rectangle(0, 5, 80, 20)
+        rrct = New Rectangle(0, 40, 80, 20)
+        ftt = Brushes.DimGray
+        ftr = Brushes.Black
+        sf = New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
+    End Sub
     ''' <summary>
     ''' The fill grows up from the bottom of the 100-px control: r 30 and t 120 give height 25 at Y
     ''' 75. A t of 0 or less leaves it empty.
@@ -26,7 +43,7 @@ Public Class O_fpr
     Private rrct As Rectangle
     Private ftr As Brush
     Private sf As StringFormat
-    Private Sub O_fpr_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub O_fpr_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         With e.Graphics
             .TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias
             .DrawImage(b, 0, 0)

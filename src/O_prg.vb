@@ -1,4 +1,19 @@
 Public Class O_prg
+    Public Sub New()
+        '初期化処理
+        MyBase.New()
+        InitializeComponent()
+        MyBase.SetStyle(ControlStyles.OptimizedDoubleBuffer, True)
+        SetStyle(ControlStyles.AllPaintingInWmPaint, True)
+        ' The 300x12 bar starts empty (width 0, source slice at its right end); the 20-px ball
+        ' runs while the file count is still 0.
+        b = My.Resources.PrgBase
+        br = My.Resources.PrgBar
+        brrct = New Rectangle(0, 0, 0, 12)
+        srct = New Rectangle(300, 0, 0, 12)
+        bl = My.Resources.Prgboll
+        blrct = New Rectangle(0, 0, 20, 12)
+    End Sub
     ''' <summary>
     ''' With FCount at 0, the block moves 5 px per call and X bounces between 0 and 280. Otherwise
     ''' the width is Par × 3, e.g. Par 40 gives 120 of 300 px.
@@ -39,7 +54,7 @@ Public Class O_prg
     Private blrct As Rectangle
     Private pre As Boolean
     Private dwn As Boolean
-    Private Sub O_prg_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub O_prg_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         e.Graphics.DrawImage(b, 0, 0)
         If pre Then
             e.Graphics.DrawImage(bl, blrct)

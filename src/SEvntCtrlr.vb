@@ -51,7 +51,7 @@ Friend Class WStrtLk
         prps("authorizedGroup") = Security.Principal.WindowsIdentity.GetCurrent().Name
         prps("secure") = True
         Dim svrChnl As New Runtime.Remoting.Channels.Ipc.IpcServerChannel(prps, Nothing)
-        Runtime.Remoting.Channels.ChannelServices.RegisterChannel(svrChnl, True)
+        Runtime.Remoting.Channels.ChannelServices.RegisterChannel(svrChnl, False)
         ' SingleCall makes a new WSsndArg for every call. Shared state therefore lives in the
         ' WSEvntCtrlr singleton.
         Runtime.Remoting.RemotingConfiguration.RegisterWellKnownServiceType(rClass, oUri, Runtime.Remoting.WellKnownObjectMode.SingleCall)
@@ -61,7 +61,7 @@ Friend Class WStrtLk
         Dim prps As New Collections.Hashtable
         prps("secure") = True
         Dim clntChnl As New Runtime.Remoting.Channels.Ipc.IpcClientChannel(prps, Nothing)
-        Runtime.Remoting.Channels.ChannelServices.RegisterChannel(clntChnl, True)
+        Runtime.Remoting.Channels.ChannelServices.RegisterChannel(clntChnl, False)
         Dim clntCl As IwsArgs = DirectCast(Activator.GetObject(rClass, "ipc://" & pNm & "/" & oUri), IwsArgs)
         ' This runs in the first instance, where it raises WSEvnt with these arguments.
         clntCl.Strt(ags)

@@ -969,7 +969,7 @@ Partial Public Class VupFrm
         If BW_c() Then Return False
 
         AJ("リスト変換")
-        Dim nml As New BackTrunk.MiLst
+        Dim nml As New BackTrunk.MiLst(True)
         With ml
             If .MLst IsNot Nothing Then
                 For Each m As MItem In .MLst
@@ -1013,7 +1013,7 @@ Partial Public Class VupFrm
 
         AJ("リスト書き出し")
         Try
-            xsave(nml, GetType(BackTrunk.VupFrm.MiLst), mlp)
+            xsave(nml, GetType(BackTrunk.MiLst), mlp)
         Catch ex As Exception
             ErJ("未処理リストの保存に失敗しました。")
             Return False

@@ -89,7 +89,7 @@ Friend Class WThread
             If dh.IsInvalid Then
                 ' This turns the Win32 error into a .NET exception so the Catch branches below
                 ' can tell a missing path or drive from other failures.
-                System.Runtime.InteropServices.Marshal.ThrowExceptionForHR(Runtime.InteropServices.Marshal.GetHRForLastWin32Error())
+                System.Runtime.InteropServices.Marshal.ThrowExceptionForHR(Marshal.GetHRForLastWin32Error())
                 Return False
             End If
             '監視処理をスレッドで開始
@@ -124,7 +124,7 @@ Friend Class WThread
                 If Not NativeMethods.ReadDirectoryChangesW(dh, FNIBf, bfsz, _
                                                     wx.SF.SubF, NativeMethods.wfltr.BT, _
                                                     rsz, Nothing, Nothing) Then
-                    System.Runtime.InteropServices.Marshal.ThrowExceptionForHR(Runtime.InteropServices.Marshal.GetHRForLastWin32Error())
+                    System.Runtime.InteropServices.Marshal.ThrowExceptionForHR(Marshal.GetHRForLastWin32Error())
                 Else
                     ' Each batch restarts the 235 ms one-shot timer, so LstSend runs only
                     ' after the folder has been quiet that long. Without Stop/Start, a burst
@@ -205,7 +205,7 @@ Friend Class WThread
                 If ni = 0 Then Exit Do
                 ' NextEntryOffset is relative to the current entry, not to the start of the
                 ' buffer. For example, entries at offsets 0, 32 and 80 hold 32, 48 and 0.
-                p = New IntPtr(ni + p.ToInt32)
+                p = New IntPtr(ni + p.ToInt64)
             Loop
         Catch ex As System.Threading.ThreadAbortException
             ' The abort is raised again at the end of this Catch, so WLoop's handler still
@@ -269,7 +269,7 @@ Friend Class WThread
             ' 1..32000 chars end parsing of this buffer.
             sz = Runtime.InteropServices.Marshal.ReadInt32(p, 8) \ 2
             If sz < 1 OrElse 32000 < sz Then Return False
-            ps = System.Runtime.InteropServices.Marshal.PtrToStringUni(New IntPtr(12 + p.ToInt32), sz)
+            ps = System.Runtime.InteropServices.Marshal.PtrToStringUni(New IntPtr(12 + p.ToInt64), sz)
         Catch ex As Exception
             If BaseM.Ac.WTEr Then
                 Dim lt As New LogItm(ex, "自動更新情報解析に失敗", _

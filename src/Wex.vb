@@ -28,7 +28,7 @@ Friend Class Wex
     ''' <summary>ファイルシステムエントリがバックアップ側に存在するかを確認。</summary>
     ''' <param name="ps">保存先のエントリ相対パス</param>
     ''' <returns>承認する場合true</returns>
-    Public ReadOnly Property ExItem(ByVal ps As String) As Boolean
+    Default Public ReadOnly Property ExItem(ByVal ps As String) As Boolean
         Get
             ' ExItem only uses prefixes, recorded skips and patterns; it never reads attributes,
             ' WEX or the hidden state.

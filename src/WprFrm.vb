@@ -213,7 +213,7 @@ Public Class WprFrm
             If NativeMethods.WTSRegisterSessionNotification(Me.Handle, NOTIFY_FOR_THIS_SESSION) Then
                 USActv = True
             Else
-                Dim result As Int32 = Runtime.InteropServices.Marshal.GetHRForLastWin32Error()
+                Dim result As Int32 = Marshal.GetHRForLastWin32Error()
                 If result <> &H800706A6 Then Runtime.InteropServices.Marshal.ThrowExceptionForHR(result)
             End If
         Catch ex As Exception
@@ -230,7 +230,7 @@ Public Class WprFrm
             If NativeMethods.WTSUnRegisterSessionNotification(Me.Handle) Then
                 USActv = False
             Else
-                Runtime.InteropServices.Marshal.ThrowExceptionForHR(Runtime.InteropServices.Marshal.GetHRForLastWin32Error())
+                Runtime.InteropServices.Marshal.ThrowExceptionForHR(Marshal.GetHRForLastWin32Error())
             End If
         Catch ex As Exception
             Dim lgr As New LogItm(ex, "ユーザー切替終了", "ユーザー切り替え待機の終了に失敗しました。", "", "wp.WTStart")

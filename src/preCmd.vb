@@ -93,13 +93,13 @@ Friend Class Mcmd
         ' del.
         If op.SK > 0 Then         '世代管理 
           Return "削除s" & _
-                   ControlChars.Space & "　" & b.Pas
+                   " "c & "　" & b.Pas
         ElseIf op.DE < 0 Then     'ダイレクト削除
           Return "削除" & _
                     "　" & "　" & b.Pas
         Else                      '削除移動
           Return "削除m" & _
-                   ControlChars.Space & "　" & b.Pas & " ->" & m.ps
+                   " "c & "　" & b.Pas & " ->" & m.ps
         End If
       Case cmd.rn                 '名変
         Return "名変" & _
