@@ -429,11 +429,12 @@ Public Module BaseM
     ''' </summary>
     Private Sub LgIns(ByVal lg As LogItm)
         SyncLock LgSLO
-            If LgLst Is Nothing Then LgLst = New List(Of LogItm)
+            ' Before the start has loaded the log (an error of the start itself), the saved one is read first.
+            If LgLst Is Nothing Then LgLst = If(xload(GetType(List(Of LogItm)), Cmb(LPas, "BackTrunk_Lg.xml")), New List(Of LogItm))
             LgLst.Insert(0, lg)
             For i As Integer = LgLst.Count - 1 To 0 Step -1
                 Dim l As LogItm = LgLst(i)
-                Dim d As Integer = If(l.Status = Jstatus.Err, Ac.ELogDay, Ac.BLogDay)
+                Dim d As Integer = If(Ac Is Nothing, 0, If(l.Status = Jstatus.Err, Ac.ELogDay, Ac.BLogDay))
                 If d > 0 AndAlso l.SDate < Now.AddDays(-d) Then
                     LgLst.RemoveAt(i)
                     If l.FNActve Then IO.File.Delete(l.FName)
@@ -514,7 +515,7 @@ Public Module BaseM
         End If
         S = xload(GetType(SaokCnf), Scfil) : If S Is Nothing Then S = New SaokCnf
         Mi = xload(GetType(MiLst), Cmb(LPas, "BackTrunk_Mls.xml")) : If Mi Is Nothing Then Mi = New MiLst(True)
-        LgLst = xload(GetType(List(Of LogItm)), Cmb(LPas, "BackTrunk_Lg.xml")) : If LgLst Is Nothing Then LgLst = New List(Of LogItm)
+        If LgLst Is Nothing Then LgLst = xload(GetType(List(Of LogItm)), Cmb(LPas, "BackTrunk_Lg.xml")) : If LgLst Is Nothing Then LgLst = New List(Of LogItm)
         BF = New BTFrend(Environment.UserName)
         Call New INForm().SPLShow()
         WP = New WprFrm : WP.WTStart()
@@ -544,6 +545,8 @@ Public Module BaseM
         End If
         DDRun(args)
         Application.Run()
+        ' The tray icon is taken down here, not left to its finalizer.
+        NI.Close() : WP.Dispose()
     End Sub
 
     ''' <summary>

@@ -26,7 +26,7 @@ Friend Class WStrtLk
 
         Try
             SvrStrt()
-        Catch exr As Runtime.Remoting.RemotingException
+        Catch exr As Exception When TypeOf exr Is Runtime.Remoting.RemotingException OrElse TypeOf exr Is Reflection.TargetInvocationException
             Try
                 ClntStrt()
             Catch sbx As Runtime.Remoting.RemotingException

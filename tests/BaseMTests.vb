@@ -22,8 +22,10 @@ Public Class BaseMTests
     End Sub
 
     ''' <summary>A backup store and one source folder, as the settings hold them.</summary>
-    Private Shared Function Store(ByVal bk As String, ByVal src As String) As SaokCnf
-        Dim s As New SaokCnf
+    Private Function Store(ByVal bk As String, ByVal src As String) As SaokCnf
+        ' The working area is moved under tmp: GetTps first replaces the working area's path
+        ' wherever it occurs, and the default one (the system temp folder) contains tmp.
+        Dim s As New SaokCnf With {.Tmp = New BTPath(Path.Combine(tmp, "work"))}
         s.Btp.Pas = bk
         Dim sf As New SFinfo With {.Title = "Docs", .Dir = True}
         sf.Btp.Pas = src
@@ -119,7 +121,7 @@ Public Class BaseMTests
     <Fact>
     Public Sub BackupSettings_SaveFailure_GoesToErrorLog()
         LPas = Path.Combine(tmp, "missing")
-        S = New SaokCnf
+        S = New SaokCnf With {.Btp = New BTPath(tmp)}
         Assert.Throws(Of DirectoryNotFoundException)(Sub() xsave(S, GetType(SaokCnf), Scfil))
         Assert.False(S.SV())
         Assert.Equal(Jstatus.Err, LgLst(0).Status)
