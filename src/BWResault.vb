@@ -9,7 +9,7 @@ Friend Class BWResault
     Friend prc As New BWPrgre
     Friend prm As New BWPrgreM
     Friend fpr As New BWPrgreF
-    Friend st As BWStat = BWStat.Non
+    Friend st As BWStat
 
     Public Sub New(ByVal l As LogItm)
         lg = l

@@ -480,7 +480,7 @@ Public Module BaseM
 #End Region
 
 #Region "起動"
-    Private NI As ntfyIcon, WP As WprFrm, BWc As BTWchr, BW As BWrkr
+    Friend NI As ntfyIcon, WP As WprFrm, BWc As BTWchr, BW As BWrkr
     ''' <summary>終了後の処理（電源操作・アプリ終了）</summary>
     Private BEj As Bend = Bend.non
     ''' <summary>実行中に届いた作業。終了後に順に実行する。</summary>
@@ -505,6 +505,8 @@ Public Module BaseM
         End If
         Dim full As Boolean
         If Ac.Vrsn <> Application.ProductVersion Then
+            ' The conversion steps read S and BF; S is replaced by the converted settings on the way.
+            S = New SaokCnf : BF = New BTFrend(Environment.UserName)
             Using v As New VupFrm
                 Select Case v.ShowDialog()
                     Case DialogResult.OK : full = True
@@ -513,6 +515,19 @@ Public Module BaseM
                 End Select
             End Using
         End If
+        Strt(full)
+        DDRun(args)
+        Application.Run()
+        ' The tray icon is taken down here, not left to its finalizer.
+        NI.Close() : WP.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Loads the settings, the pending list and the log, shows the splash, and creates and joins the
+    ''' tray icon, the device window, the watcher and the first run (full after an upgrade, else the
+    ''' start-up run when automatic backup is on).
+    ''' </summary>
+    Friend Sub Strt(ByVal full As Boolean)
         S = xload(GetType(SaokCnf), Scfil) : If S Is Nothing Then S = New SaokCnf
         Mi = xload(GetType(MiLst), Cmb(LPas, "BackTrunk_Mls.xml")) : If Mi Is Nothing Then Mi = New MiLst(True)
         If LgLst Is Nothing Then LgLst = xload(GetType(List(Of LogItm)), Cmb(LPas, "BackTrunk_Lg.xml")) : If LgLst Is Nothing Then LgLst = New List(Of LogItm)
@@ -543,10 +558,6 @@ Public Module BaseM
         ElseIf S.auto AndAlso Not IsNull(S.Btp.Pas) Then
             BRun(BWKinds.Boot, Bend.non, New Phase(BWPhase.ABoot))
         End If
-        DDRun(args)
-        Application.Run()
-        ' The tray icon is taken down here, not left to its finalizer.
-        NI.Close() : WP.Dispose()
     End Sub
 
     ''' <summary>

@@ -12,6 +12,9 @@ Partial Friend Class LogItmView
     Public Sub New()
         InitializeComponent()
         If Me.Font.Name <> bt_fnt Then Me.Font = New Font(bt_fnt, Font.Size)
+        ' Mono's DataGridView paints with the default cell style's own font and does not fall back
+        ' to the grid's font as .NET does.
+        DV.DefaultCellStyle.Font = DV.Font
     End Sub
 
     Public Sub New(ByVal lvc As ListView)

@@ -41,8 +41,17 @@ Public Class InstallerTests
         Directory.Delete(tmp, True)
     End Sub
 
+    ''' <summary>
+    ''' The parameters as .NET's InstallContext hands them on (name without "/", value as given).
+    ''' Mono's InstallContext parses a command line differently (keeps the "/", turns "1" into
+    ''' "true") and Mono's installutil passes none, so they are set directly.
+    ''' </summary>
     Private Function Inst() As Installer1
-        Return New Installer1 With {.Context = New InstallContext(Nothing, {"/aps=" & exe, "/eps=" & exe, "/ddir=" & ddir, "/sdir=" & sdir, "/dtp=1", "/stp=1"})}
+        Dim c As New InstallContext
+        For Each kv In {({"aps", exe}), ({"eps", exe}), ({"ddir", ddir}), ({"sdir", sdir}), ({"dtp", "1"}), ({"stp", "1"})}
+            c.Parameters(kv(0)) = kv(1)
+        Next
+        Return New Installer1 With {.Context = c}
     End Function
 
     Private Shared Function RunValue() As Object
