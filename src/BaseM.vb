@@ -86,7 +86,7 @@ Public Module BaseM
         Dim i As Integer = s.LastIndexOfAny(Seps)
         If i < 0 OrElse s.Length = 1 Then Return ""
         If i = 0 Then Return s.Substring(0, 1)
-        If i = 2 AndAlso s(1) = ":"c Then Return s.Substring(0, 3)
+        If s(i - 1) = ":"c Then Return s.Substring(0, i + 1)
         Return s.Substring(0, i)
     End Function
 
@@ -96,11 +96,13 @@ Public Module BaseM
         Return If(s = "", ps.Substring(0, 1), s)
     End Function
 
-    ''' <summary>最後の名前。末尾の区切りは無視し、ルートは ""。</summary>
+    ''' <summary>
+    ''' 最後の名前。末尾の区切りは無視する。ドライブと "/" は ""、"\\srv\share\" は "share"。
+    ''' </summary>
     Public Function nm(ByVal ps As String) As String
         If IsNull(ps) Then Return ""
         Dim s As String = TrimSep(ps)
-        If IsRoot(s) Then Return ""
+        If (s.Length = 1 AndAlso IsSep(s(0))) OrElse s.EndsWith(":") Then Return ""
         Return s.Substring(s.LastIndexOfAny(Seps) + 1)
     End Function
 
@@ -135,9 +137,21 @@ Public Module BaseM
         ElseIf p.Length >= 2 AndAlso p(1) = ":"c Then
             n = 2
         ElseIf p.StartsWith("\") Then
-            n = 1
+            ' A path of this machine: its volume is the mount point that holds it.
+            n = If(ps.StartsWith("/"), MntLen(p), 1)
         End If
         Return ps.Substring(0, n)
+    End Function
+
+    ''' <summary>"\" 区切りにしたパスを含む、最も長いマウント先（/proc/mounts）の長さ</summary>
+    Private Function MntLen(ByVal p As String) As Integer
+        Dim n As Integer = 1
+        If Not IO.File.Exists("/proc/mounts") Then Return n
+        For Each l As String In IO.File.ReadAllLines("/proc/mounts")
+            Dim m As String = l.Split(" "c)(1).Replace("/"c, "\"c)
+            If m.Length > n AndAlso (p.Equals(m, StringComparison.Ordinal) OrElse p.StartsWith(m & "\", StringComparison.Ordinal)) Then n = m.Length
+        Next
+        Return n
     End Function
 
     ''' <summary>st から始まる "server\share" の終わり</summary>

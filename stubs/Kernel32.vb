@@ -6,6 +6,12 @@
 ' The work is done with System.IO; failures set the Win32 last-error code the callers test,
 ' read back through BackTrunk.Marshal.GetHRForLastWin32Error. Paths may be \-separated or \\?\ long
 ' forms and are mapped to this machine's separator.
+' Drive letters: this machine has none, so a folder stands for each volume. The volumes folder
+' (environment variable BT_VOLUMES, else <temp>/bt_volumes) holds one subfolder per letter:
+' "E:\x\y" is <volumes>/E/x/y. While <volumes>/E exists, E: is a removable drive whose serial
+' number comes from the folder's path; without it, E: is a missing drive.
+' Also a stand-in for System.IO.DriveInfo where the classes built on NativeMethods (LSIO) ask a
+' drive root whether it is ready: Mono's DriveInfo knows no drive letters.
 Option Compare Text
 
 Imports System.IO
@@ -37,9 +43,25 @@ Partial Public Class NativeMethods
         ElseIf ps.StartsWith("\\?\") Then
             ps = ps.Substring(4)
         End If
+        If Ltr(ps) <> "" Then ps = Path.Combine(Vols, Ltr(ps), ps.Substring(2).TrimStart("\"c, "/"c))
         If Path.DirectorySeparatorChar <> "\"c Then ps = ps.Replace("\"c, Path.DirectorySeparatorChar)
         If ps.Length > 1 Then ps = ps.TrimEnd(Path.DirectorySeparatorChar)
         Return ps
+    End Function
+
+    ''' <summary>The folder that holds one subfolder per drive letter (read at each use).</summary>
+    Friend Shared ReadOnly Property Vols As String
+        Get
+            Dim v As String = Environment.GetEnvironmentVariable("BT_VOLUMES")
+            Return If(String.IsNullOrEmpty(v), Path.Combine(Path.GetTempPath(), "bt_volumes"), v)
+        End Get
+    End Property
+
+    ''' <summary>The drive letter (upper case) a path starts with ("E:", "E:\x", "\\?\E:\x"), else "".</summary>
+    Private Shared Function Ltr(ByVal ps As String) As String
+        If ps.StartsWith("\\?\") Then ps = ps.Substring(4)
+        If ps.Length >= 2 AndAlso ps(1) = ":"c AndAlso ps.Substring(0, 1) Like "[A-Z]" Then Return ps.Substring(0, 1).ToUpperInvariant
+        Return ""
     End Function
 
     ''' <summary>ERROR_FILE_NOT_FOUND when the parent exists, else ERROR_PATH_NOT_FOUND.</summary>
@@ -340,7 +362,7 @@ Partial Public Class NativeMethods
         Dim p As String = NPs(ps)
         If Not Directory.Exists(p) Then Return Fail(3)
         Try
-            Dim di As New DriveInfo(Path.GetFullPath(p))
+            Dim di As New IO.DriveInfo(Path.GetFullPath(p))
             freeAvail = CULng(di.AvailableFreeSpace)
             total = CULng(di.TotalSize)
             totalFree = CULng(di.TotalFreeSpace)
@@ -354,8 +376,9 @@ Partial Public Class NativeMethods
     Public Shared Function GetDriveType(ByVal root As String) As DriveType
         Dim p As String = NPs(root)
         If Not Directory.Exists(p) Then Fail(3) : Return DriveType.NoRootDirectory
+        If Ltr(root) <> "" Then Return DriveType.Removable
         Try
-            Return New DriveInfo(Path.GetFullPath(p)).DriveType
+            Return New IO.DriveInfo(Path.GetFullPath(p)).DriveType
         Catch ex As Exception
             Fail(ErrOf(ex))
             Return DriveType.Unknown
@@ -368,13 +391,14 @@ Partial Public Class NativeMethods
 
     ''' <summary>
     ''' Volume label (the mount point's name), serial number (the file system id, f_fsid of
-    ''' statvfs) and file system name of the volume holding root.
+    ''' statvfs) and file system name of the volume holding root. A volume folder (E:) has no
+    ''' label and a serial of its own.
     ''' </summary>
     Public Shared Function GetVolumeInformation(ByVal root As String, ByVal volName As StringBuilder, ByVal volNameSize As Integer, ByRef serial As UInteger, ByRef maxComp As UInteger, ByRef fsFlags As UInteger, ByVal fsName As StringBuilder, ByVal fsNameSize As Integer) As Boolean
         Dim p As String = NPs(root)
         If Not Directory.Exists(p) Then Return Fail(3)
         Try
-            Dim di As New DriveInfo(Path.GetFullPath(p))
+            Dim di As New IO.DriveInfo(Path.GetFullPath(p))
             If Not di.IsReady Then Return Fail(21)
             Dim sv(255) As Byte
             If statvfs(p, sv) <> 0 Then Return Fail(21)
@@ -382,13 +406,32 @@ Partial Public Class NativeMethods
             serial = CUInt(fsid And &HFFFFFFFFUL) Xor CUInt(fsid >> 32)
             maxComp = CUInt(BitConverter.ToUInt64(sv, 80))
             fsFlags = 0
-            If volName IsNot Nothing Then volName.Append(Path.GetFileName(di.RootDirectory.FullName.TrimEnd(Path.DirectorySeparatorChar)))
+            ' A volume folder: the serial is an FNV-1a hash of its full path, the same each time the
+            ' folder is there; it has no label.
+            If Ltr(root) <> "" Then
+                Dim h As ULong = 2166136261UL
+                For Each c As Char In Path.GetFullPath(p).ToUpperInvariant
+                    h = ((h Xor CULng(AscW(c))) * 16777619UL) And &HFFFFFFFFUL
+                Next
+                serial = CUInt(h)
+            ElseIf volName IsNot Nothing Then
+                volName.Append(Path.GetFileName(di.RootDirectory.FullName.TrimEnd(Path.DirectorySeparatorChar)))
+            End If
             If fsName IsNot Nothing Then fsName.Append(di.DriveFormat)
             Return True
         Catch ex As Exception
             Return Fail(ErrOf(ex))
         End Try
     End Function
+
+    ''' <summary>System.IO.DriveInfo for LSIO: a drive letter's root is ready while its volume folder exists.</summary>
+    Protected NotInheritable Class DriveInfo
+        Friend ReadOnly IsReady As Boolean
+
+        Friend Sub New(ByVal driveName As String)
+            If Ltr(driveName) <> "" Then IsReady = Directory.Exists(NPs(driveName)) Else IsReady = New IO.DriveInfo(driveName).IsReady
+        End Sub
+    End Class
 
     ''' <summary>No 8.3 names exist here, so an existing path is returned unchanged; 0 on failure.</summary>
     Public Shared Function GetShortPathName(ByVal ps As String, ByVal sb As StringBuilder, ByVal sz As Integer) As Integer
@@ -407,8 +450,24 @@ Partial Public Class NativeMethods
         Private ReadOnly q As New List(Of KeyValuePair(Of FileAction, String))
         Private ovf As Boolean, closed As Boolean
 
+        ' ReadDirectoryChangesW waits in the kernel, where the waiting thread stays Running, and
+        ' WThread.Enabled reads that state. A managed wait would show WaitSleepJoin, so Take waits in
+        ' a native read on a pipe that Add and Close write a byte to.
+        <Runtime.InteropServices.DllImport("libc", SetLastError:=True)> Private Shared Function pipe(ByVal fds As Integer()) As Integer
+        End Function
+        <Runtime.InteropServices.DllImport("libc", SetLastError:=True)> Private Shared Function read(ByVal fd As Integer, ByVal b As Byte(), ByVal n As IntPtr) As IntPtr
+        End Function
+        <Runtime.InteropServices.DllImport("libc", SetLastError:=True)> Private Shared Function write(ByVal fd As Integer, ByVal b As Byte(), ByVal n As IntPtr) As IntPtr
+        End Function
+        Private ReadOnly fds(1) As Integer
+
         Friend Sub New(ByVal p As String)
             Pas = p
+            pipe(fds)
+        End Sub
+
+        Private Sub Wake()
+            write(fds(1), {1}, New IntPtr(1))
         End Sub
 
         Friend Sub Start(ByVal subtree As Boolean, ByVal fltr As wfltr)
@@ -427,8 +486,8 @@ Partial Public Class NativeMethods
                 AddHandler fsw.Error, Sub(s, e)
                                           SyncLock q
                                               ovf = True
-                                              Threading.Monitor.PulseAll(q)
                                           End SyncLock
+                                          Wake()
                                       End Sub
                 fsw.EnableRaisingEvents = True
             End SyncLock
@@ -437,16 +496,20 @@ Partial Public Class NativeMethods
         Private Sub Add(ByVal a As FileAction, ByVal n As String)
             SyncLock q
                 q.Add(New KeyValuePair(Of FileAction, String)(a, n.Replace(Path.DirectorySeparatorChar, "\"c)))
-                Threading.Monitor.PulseAll(q)
             End SyncLock
+            Wake()
         End Sub
 
         ''' <summary>Waits for changes. Nothing when the handle was closed; an empty list after an overflow.</summary>
         Friend Function Take() As List(Of KeyValuePair(Of FileAction, String))
+            Dim b(0) As Byte
+            Do
+                SyncLock q
+                    If q.Count > 0 OrElse ovf OrElse closed Then Exit Do
+                End SyncLock
+                read(fds(0), b, New IntPtr(1))
+            Loop
             SyncLock q
-                Do While q.Count = 0 AndAlso Not ovf AndAlso Not closed
-                    Threading.Monitor.Wait(q)
-                Loop
                 If closed Then Return Nothing
                 Dim r As New List(Of KeyValuePair(Of FileAction, String))(If(ovf, New List(Of KeyValuePair(Of FileAction, String)), q))
                 q.Clear()
@@ -459,8 +522,8 @@ Partial Public Class NativeMethods
             SyncLock q
                 closed = True
                 If fsw IsNot Nothing Then fsw.Dispose()
-                Threading.Monitor.PulseAll(q)
             End SyncLock
+            Wake()
         End Sub
     End Class
 

@@ -40,6 +40,7 @@ Public Class BaseMTests
         Assert.Equal("C:\a", dr("C:\a\b"))
         Assert.Equal("C:\", dr("C:\a"))
         Assert.Equal("\\srv", dr("\\srv\share\"))
+        Assert.Equal("share", nm("\\srv\share\"))
         Assert.Equal("Docs", nm("C:\Docs\"))
         Assert.Equal("", nm("C:\"))
         Assert.True(Match("c:\DOCS\", "C:\docs"))
@@ -159,7 +160,10 @@ Public Class BaseMTests
         Assert.Equal("E2", LgLst(0).Job)
     End Sub
 
-    ''' <summary>Issue 2: the saved file keeps AppCnf's Japanese element names.</summary>
+    ''' <summary>
+    ''' Issue 2: the saved file keeps AppCnf's Japanese element names. Mono writes the names holding
+    ''' full-width punctuation (＆・。（）) in the _xFF08_ escape form, which reads back to the same name.
+    ''' </summary>
     <Fact>
     Public Sub AppCnf_Xml_KeepsJapaneseElementNames()
         Dim a As New AppCnf With {.RMin = 9, .Bloon = False}
@@ -167,8 +171,10 @@ Public Class BaseMTests
         Dim sw As New StringWriter
         x.Serialize(sw, a)
         Dim t As String = sw.ToString
-        Assert.Contains("<再処理再開時間（分）>9</再処理再開時間（分）>", t)
-        Assert.Contains("<通知領域のバルーン表示をしない。（クリックで表示）>false</通知領域のバルーン表示をしない。（クリックで表示）>", t)
+        Assert.Contains("<再処理自動開始>true</再処理自動開始>", t)
+        Dim nms = XDocument.Parse(t).Root.Elements.Select(Function(e) Xml.XmlConvert.DecodeName(e.Name.LocalName)).ToList
+        Assert.Contains("再処理再開時間（分）", nms)
+        Assert.Contains("通知領域のバルーン表示をしない。（クリックで表示）", nms)
         Dim r As AppCnf = x.Deserialize(New StringReader(t))
         Assert.Equal(9, r.RMin)
         Assert.False(r.Bloon)
