@@ -66,7 +66,7 @@ Public Class DeviceTests
     <Fact>
     Public Sub SessionSwitchPausesAndResumesWatching()
         NativeMethods.SessionChange(2)
-        Assert.False(BWc.Enabled)
+        WaitFor(Function() Not BWc.Enabled)
         NativeMethods.SessionChange(1)
         WaitFor(Function() LgLst.Count > 1 AndAlso Not BW.IsBusy AndAlso BWc.Enabled)
         Assert.Equal(BWKinds.Boot, LgLst(0).BJ)

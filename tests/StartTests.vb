@@ -149,6 +149,19 @@ Public Class StartTests
     <InlineData(WendMode.log)>
     <InlineData(WendMode.bup)>
     Public Sub ExitWithWaitingFilesFollowsEndMode(ByVal m As WendMode)
+        Try
+            RunAndExit(m)
+        Finally
+            ' The exit posted the quit for this thread's message loop; a loop of the test's own
+            ' takes it, so later tests can show windows.
+            Using ctx As New ApplicationContext, t As New Windows.Forms.Timer With {.Interval = 2000}
+                AddHandler t.Tick, Sub() ctx.ExitThread()
+                t.Start() : Application.Run(ctx)
+            End Using
+        End Try
+    End Sub
+
+    Private Sub RunAndExit(ByVal m As WendMode)
         Ac.EndMode = m
         Start(auto:=True)
         WaitRun(0)
