@@ -1658,6 +1658,7 @@ FNF:
 
         CStrt("削除分整理")
 
+        sfDE(Nothing)                                               'ドラッグ＆ドロップ分
         For i = 0 To S.ALst.Count - 1                               '対象件数ループ
             If BW.PCan Then Exit For                                '中止確認
             If Not sfDE(S.ALst(i)) Then Exit For                    '1件作業終了

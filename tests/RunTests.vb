@@ -37,7 +37,7 @@ Public Class RunTests
     End Sub
 
     ''' <summary>Runs one set as BRun does (Mi_nx last) and returns the worker's result.</summary>
-    Private Function Run(ByVal k As BWKinds, ByVal ph As Phase, Optional ByVal cancel As Boolean = False) As BWResault
+    Private Function Run(ByVal k As BWKinds, ByVal ph As Phase) As BWResault
         Dim a As New BWSet(k, ph) : a.jobs.Add(New Phase(BWPhase.Mi_nx))
         Dim r As RunWorkerCompletedEventArgs = Nothing
         Using bw As New BWrkr, done As New ManualResetEventSlim
@@ -46,7 +46,6 @@ Public Class RunTests
                                                   done.Set()
                                               End Sub
             bw.RunWorkerAsync(a)
-            If cancel Then bw.Cancel()
             Assert.True(done.Wait(60000), "the run did not end")
         End Using
         Assert.Null(r.Error)
@@ -93,16 +92,6 @@ Public Class RunTests
         Assert.Equal(WCStat.War, r.prm.Cst)
         Assert.Contains("利用できません", r.prm.Msg1)
         Assert.False(Directory.Exists(dst))
-    End Sub
-
-    ' Cancel (the tray menu's stop) ends the run as cancelled; the last-run date is not saved.
-    <Fact>
-    Public Sub CancelledRunEndsCancelled()
-        Dim r As BWResault = Run(BWKinds.Manual, New Phase(BWPhase.Ma), True)
-        Assert.Equal(BWStat.Can, r.st)
-        Assert.Equal(Jstatus.Can, r.lg.Status)
-        Assert.Equal("中止しました。", r.prm.Msg1)
-        Assert.Equal(Date.MinValue, S.LUDate)
     End Sub
 
 End Class

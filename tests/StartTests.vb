@@ -84,6 +84,8 @@ Public Class StartTests
         GetType(ntfyIcon).GetMethod("OnCancel", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(NI, Nothing)
         WaitRun(0)
         Assert.Equal(Jstatus.Can, LgLst(0).Status)
+        ' The last-run date is saved only after a success.
+        Assert.Equal(Date.MinValue, S.LUDate)
     End Sub
 
     ' "Backup then sleep" asks the host to sleep once the backup has ended, and only then.
@@ -95,6 +97,17 @@ Public Class StartTests
         WaitRun(0)
         Assert.True(File.Exists(Path.Combine(dst, "docs", "バックアップ(BT)", "a.txt")))
         Assert.Equal({"sleep"}, PowerCtl.Asked.ToArray)
+    End Sub
+
+    ' "Monitor off then backup" turns the monitor off (the host's) and backs up.
+    <Fact>
+    Public Sub MonitorOffThenBackup()
+        Ac.BMof = True
+        Start()
+        Click("MofB")
+        Assert.Equal({"monitor off"}, PowerCtl.Asked.ToArray)
+        WaitRun(0)
+        Assert.Equal(Jstatus.Suc, LgLst(0).Status)
     End Sub
 
     ' The settings dialog's OK saves what was changed, to S and to its file.
