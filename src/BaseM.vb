@@ -567,10 +567,11 @@ Public Module BaseM
         AddHandler BWc.Warning, AddressOf NI.War
         AddHandler BWc.Wachnged, AddressOf NI.CWChng
         AddHandler WSEvntCtrlr.GI.WSEvnt, Sub(sn, e) DDRun(e.Args)
+        ' The start-up run also clears deleted data past its days (DE).
         If full Then
-            BRun(BWKinds.Full, Bend.non, New Phase(BWPhase.Full))
+            BRun(BWKinds.Full, Bend.non, New Phase(BWPhase.Full), New Phase(BWPhase.DE))
         ElseIf S.auto AndAlso Not IsNull(S.Btp.Pas) Then
-            BRun(BWKinds.Boot, Bend.non, New Phase(BWPhase.ABoot))
+            BRun(BWKinds.Boot, Bend.non, New Phase(BWPhase.ABoot), New Phase(BWPhase.DE))
         End If
     End Sub
 
@@ -639,7 +640,8 @@ Public Module BaseM
     End Sub
 
     Private Sub BStart(ByVal ej As Bend)
-        If Ac.Full Then BRun(BWKinds.Full, ej, New Phase(BWPhase.Full)) Else BRun(BWKinds.Manual, ej, New Phase(BWPhase.Ma))
+        ' A backup by hand also clears deleted data past its days (DE).
+        If Ac.Full Then BRun(BWKinds.Full, ej, New Phase(BWPhase.Full), New Phase(BWPhase.DE)) Else BRun(BWKinds.Manual, ej, New Phase(BWPhase.Ma), New Phase(BWPhase.DE))
     End Sub
 
     Private Sub MonOff(ByVal bm As Boolean)
