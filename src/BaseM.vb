@@ -448,7 +448,7 @@ Public Module BaseM
             LgLst.Insert(0, lg)
             For i As Integer = LgLst.Count - 1 To 0 Step -1
                 Dim l As LogItm = LgLst(i)
-                Dim d As Integer = If(Ac Is Nothing, 0, If(l.Status = Jstatus.Err, Ac.ELogDay, Ac.BLogDay))
+                Dim d As Integer = If(Ac Is Nothing, 0, If(l.Status = Jstatus.Err OrElse l.Status = Jstatus.Err2, Ac.ELogDay, Ac.BLogDay))
                 If d > 0 AndAlso l.SDate < Now.AddDays(-d) Then
                     LgLst.RemoveAt(i)
                     If l.FNActve Then IO.File.Delete(l.FName)
@@ -519,8 +519,14 @@ Public Module BaseM
         End If
         Dim full As Boolean
         If Ac.Vrsn <> Application.ProductVersion Then
-            ' The conversion steps read S and BF; S is replaced by the converted settings on the way.
-            S = New SaokCnf : BF = New BTFrend(Environment.UserName)
+            ' The conversion steps read S and BF, and the newer ones save S as it is.
+            Try
+                S = xload(GetType(SaokCnf), Scfil)
+            Catch ex As InvalidOperationException
+                ' An older shape that does not read: the conversion builds S from the old file.
+            End Try
+            If S Is Nothing Then S = New SaokCnf
+            BF = New BTFrend(Environment.UserName)
             Using v As New VupFrm
                 Select Case v.ShowDialog()
                     Case DialogResult.OK : full = True
@@ -564,7 +570,7 @@ Public Module BaseM
         End With
         BWc = New BTWchr
         AddHandler BWc.BStart, Sub(p) BRun(BWKinds.Auto, Bend.non, p)
-        AddHandler BWc.Warning, AddressOf NI.War
+        AddHandler BWc.Warning, Sub(t, m) WP.BeginInvoke(New Action(Sub() NI.War(t, m)))
         AddHandler BWc.Wachnged, AddressOf NI.CWChng
         AddHandler WSEvntCtrlr.GI.WSEvnt, Sub(sn, e) DDRun(e.Args)
         ' The start-up run also clears deleted data past its days (DE).
@@ -595,7 +601,8 @@ Public Module BaseM
         BEj = ej
         BW = New BWrkr
         AddHandler BW.ProgressChanged, AddressOf BWPrg
-        AddHandler BW.WarMess, Sub(m) NI.BWRes(m)
+        ' Warnings come from the worker's thread; the tray shows them on its own.
+        AddHandler BW.WarMess, Sub(m) WP.BeginInvoke(New Action(Sub() NI.BWRes(m)))
         AddHandler BW.ErrMess, Sub(m, lg) ELgADD(lg)
         AddHandler BW.RunWorkerCompleted, AddressOf BWEnd
         NI.WrkChng(True)
@@ -617,6 +624,8 @@ Public Module BaseM
             LogADD(r.lg)
             NI.BWRes(r)
             If r.st = BWStat.Suc Then NI.SucEnd()
+            ' An upgrade that asked for a full sync is done once that sync has succeeded.
+            If r.st = BWStat.Suc AndAlso r.lg.BJ = BWKinds.Full AndAlso Ac.Vrsn <> Application.ProductVersion Then Ac.Vrsn = Application.ProductVersion : AcnfSV()
         End If
         NI.MiActved(Mi.Actv)
         If Ac.RAuto AndAlso Mi.MiActv Then RTmr.Interval = Ac.RMin * 60000 : RTmr.Start()

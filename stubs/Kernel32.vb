@@ -417,7 +417,14 @@ Partial Public Class NativeMethods
             ElseIf volName IsNot Nothing Then
                 volName.Append(Path.GetFileName(di.RootDirectory.FullName.TrimEnd(Path.DirectorySeparatorChar)))
             End If
-            If fsName IsNot Nothing Then fsName.Append(di.DriveFormat)
+            ' Windows names the file systems the program tells apart (BaseM.GetFsys).
+            If fsName IsNot Nothing Then
+                Select Case di.DriveFormat.ToLowerInvariant
+                    Case "vfat", "msdos" : fsName.Append("FAT32")
+                    Case "ntfs", "ntfs3", "fuseblk" : fsName.Append("NTFS")
+                    Case Else : fsName.Append(di.DriveFormat)
+                End Select
+            End If
             Return True
         Catch ex As Exception
             Return Fail(ErrOf(ex))
@@ -458,6 +465,8 @@ Partial Public Class NativeMethods
         <Runtime.InteropServices.DllImport("libc", SetLastError:=True)> Private Shared Function read(ByVal fd As Integer, ByVal b As Byte(), ByVal n As IntPtr) As IntPtr
         End Function
         <Runtime.InteropServices.DllImport("libc", SetLastError:=True)> Private Shared Function write(ByVal fd As Integer, ByVal b As Byte(), ByVal n As IntPtr) As IntPtr
+        End Function
+        <Runtime.InteropServices.DllImport("libc", SetLastError:=True)> Private Shared Function close(ByVal fd As Integer) As Integer
         End Function
         Private ReadOnly fds(1) As Integer
 
@@ -510,7 +519,8 @@ Partial Public Class NativeMethods
                 read(fds(0), b, New IntPtr(1))
             Loop
             SyncLock q
-                If closed Then Return Nothing
+                ' The handle is closed: the waiting is over for good, and so is the pipe.
+                If closed Then close(fds(0)) : close(fds(1)) : Return Nothing
                 Dim r As New List(Of KeyValuePair(Of FileAction, String))(If(ovf, New List(Of KeyValuePair(Of FileAction, String)), q))
                 q.Clear()
                 ovf = False
