@@ -68,9 +68,11 @@ Partial Friend Class ntfyIcon
         With dtmr
             .AutoReset = False
             .Interval = SystemInformation.DoubleClickTime
+            .SynchronizingObject = Mstrp
             AddHandler dtmr.Elapsed, AddressOf ntfy_tick
         End With
         Itmr.AutoReset = True
+        Itmr.SynchronizingObject = Mstrp
         Call HndCHenge()
     End Sub
     Private sucDance As Boolean
@@ -106,7 +108,7 @@ Partial Friend Class ntfyIcon
 #End Region
 #Region "アイコン染"
     ''' <summary>
-    ''' Runs on a thread-pool thread because Itmr is a System.Timers.Timer. Frames stop while the
+    ''' Runs on the UI thread, as Itmr's SynchronizingObject is Mstrp. Frames stop while the
     ''' success animation owns the icon.
     ''' </summary>
     Private Sub Itmr_Tick(ByVal sender As Object, ByVal e As ElapsedEventArgs)
@@ -168,6 +170,7 @@ Partial Friend Class ntfyIcon
         Dim stmr As New System.Timers.Timer
         stmr.AutoReset = False
         stmr.Interval = 120
+        stmr.SynchronizingObject = Mstrp
         AddHandler stmr.Elapsed, AddressOf Stmr_Tick
         stmr.Start()
     End Sub
@@ -178,8 +181,8 @@ Partial Friend Class ntfyIcon
     Private Sub Stmr_Tick(ByVal s As Object, ByVal e As ElapsedEventArgs)
         Dim tmr As System.Timers.Timer = s
         Static snt As Integer = 0
-        ' The timer fires on a thread-pool thread, and ApExit may set endDance meanwhile, so the
-        ' frame step is serialized on Me.
+        ' The timer fires on the UI thread (SynchronizingObject), and ApExit may set endDance
+        ' meanwhile, so the frame step is serialized on Me.
         SyncLock Me
             If SIcn IsNot Nothing AndAlso SIcn.Count > snt Then
                 ntfy.Icon = SIcn(snt)

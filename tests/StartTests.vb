@@ -165,12 +165,10 @@ Public Class StartTests
         Try
             RunAndExit(m)
         Finally
-            ' The exit posted the quit for this thread's message loop; a loop of the test's own
-            ' takes it, so later tests can show windows.
-            Using ctx As New ApplicationContext, t As New Windows.Forms.Timer With {.Interval = 2000}
-                AddHandler t.Tick, Sub() ctx.ExitThread()
-                t.Start() : Application.Run(ctx)
-            End Using
+            ' The exit (after the success animation, on this thread) posts the quit for this
+            ' thread's message loop; the test pumps it away, so later tests can show windows.
+            Dim t As Date = Now
+            Do While Now - t < TimeSpan.FromSeconds(2) : Application.DoEvents() : Thread.Sleep(20) : Loop
         End Try
     End Sub
 
