@@ -823,9 +823,9 @@ NxFe:
     End Sub
 
     ''' <summary>
-    ''' dcs maps each file's full path to the path built from its short name. Add throws on a
-    ''' key that is already present. The result reflects the whole dictionary, including entries
-    ''' added by earlier calls.
+    ''' dcs maps each file's full path to the path built from its short name, or from its long
+    ''' name when it has none. Add throws on a key that is already present. The result reflects
+    ''' the whole dictionary, including entries added by earlier calls.
     ''' </summary>
     Friend Shared Function GetLLobjs(ByVal ps As String, ByVal fltr As String, ByRef dcs As Dictionary(Of String, String), ByRef Dlst As List(Of String)) As Boolean
         Dim ff As New WIN32_FIND_DATA
@@ -840,7 +840,7 @@ NxFe:
                         Else
                             ' Like is case-insensitive under Option Compare Text. Folders are
                             ' not filtered by fltr.
-                            If ff.Fname Like fltr Then dcs.Add(Cmb(ps, ff.Fname), Cmb(ps, ff.Sname))
+                            If ff.Fname Like fltr Then dcs.Add(Cmb(ps, ff.Fname), Cmb(ps, If(IsNull(ff.Sname), ff.Fname, ff.Sname)))
                         End If
                 End Select
             Loop While FNF(sh, ff)

@@ -21,9 +21,9 @@ Partial Public Class VupFrm
     ''' </summary>
     Private rst As Boolean = False
     ''' <summary>
-    ''' mls maps path length to ALst index; c5_BopCnv fills it.
+    ''' mls holds the ALst indexes from the shortest path to the longest; c5_BopCnv fills it.
     ''' </summary>
-    Private mls As SortedDictionary(Of Integer, Integer)
+    Private mls As List(Of Integer)
     ''' <summary>
     ''' nx and yn hold the remembered answer to the overflow question in mvskF.
     ''' </summary>
@@ -106,14 +106,14 @@ Partial Public Class VupFrm
                         Exit Do
                     End If
             End Select
+            ' S_o, the old settings shape, is loaded here and read by JobCounter (c5) and the
+            ' steps up to j17. j17 turns it into S.
+            If V < 1050 Then S_o = xload(GetType(SaokCnf_o1040), Scfil)
             If JobCounter() Then
                 EnJ(Windows.Forms.DialogResult.Yes, "作業内容と処理ステップの計算が終了しました。")
             Else
                 EnJ(Windows.Forms.DialogResult.Yes, "処理ステップの計算に失敗しました。" & vbCrLf & "処理進捗の表示が正常に行えませんが処理自体は続行可能なため続行します。")
             End If
-            ' S_o, the old settings shape, is loaded here and read by the steps up to j17. j17
-            ' turns it into S.
-            If V < 1050 Then S_o = xload(GetType(SaokCnf_o1040), Scfil)
 
             If Not j1_elgCnv() Then Exit Do
             If Not j2_DrvCnv() Then Exit Do
@@ -581,12 +581,9 @@ Partial Public Class VupFrm
     Private Function c5_BopCnv() As Integer
         If V > 1007 Then Return 0
 
-        mls = New SortedDictionary(Of Integer, Integer)
-        For i As Integer = 0 To S_o.ALst.Count - 1
-            ' Keyed by path length so that j5 can walk from the longest path to the shortest.
-            ' SortedDictionary.Add throws on a repeated key.
-            mls.Add(S_o.ALst(i).pas.Length, i)
-        Next
+        ' Ordered by path length so that j5 can walk from the longest path to the shortest;
+        ' equal lengths are all kept.
+        mls = Enumerable.Range(0, S_o.ALst.Count).OrderBy(Function(i) S_o.ALst(i).pas.Length).ToList
         ' Each source moves with weight 10 (8 in MVTar, 2 in MVDL). Drag-and-drop takes another 10
         ' in DDBopCnv, plus 1. Example: 3 sources give 41.
         Return CInt((mls.Count + 1) * 10 + 1)
@@ -603,8 +600,8 @@ Partial Public Class VupFrm
         ' its parent.
         For i As Integer = mls.Count - 1 To 0 Step -1
             If BW_c() Then Return False
-            AJ("[ " & S_o.ALst(mls.Values(i)).Title & " ]の移動")
-            If Not sfBopCnv(S_o.ALst(mls.Values(i))) Then Return False
+            AJ("[ " & S_o.ALst(mls(i)).Title & " ]の移動")
+            If Not sfBopCnv(S_o.ALst(mls(i))) Then Return False
         Next
         If BW_c() Then Return False
         AJ("設定外保存ファイルの移動")

@@ -168,6 +168,52 @@ Public Class VupTests
         Assert.Equal("1.0.8.0", Ac.Vrsn)
     End Sub
 
+    ' 1.0.0.7 settings with two targets whose paths have the same length: the old layout
+    ' dest/<path>/… moves under each target's バックアップ(BT), and what is left under
+    ' ドラッグ＆ドロップ.
+    <Fact>
+    Public Sub Upgrade1007SortsTargetsOfEqualPathLength()
+        Dim pic As String = Path.Combine(tmp, "pics")
+        WriteOld("1.0.0.7")
+        Dim so As VupFrm.SaokCnf_o1040 = xload(GetType(VupFrm.SaokCnf_o1040), Scfil)
+        so.ALst.Add(New VupFrm.SFinfo_o1040 With {.ID = 2, .Fol = True, .pas = pic, .root = "/", .Filtr = "*", .Fop = SearchOption.AllDirectories})
+        xsave(so, GetType(VupFrm.SaokCnf_o1040), Scfil)
+        BF.SetFriend(dst)
+        For Each d In {src, pic, "/old"}
+            Directory.CreateDirectory(Path.Combine(dst, d.Substring(1)))
+            File.WriteAllText(Path.Combine(dst, d.Substring(1), "a.txt"), d)
+        Next
+
+        Using f As New VupFrm
+            Assert.Equal(DialogResult.Yes, Drive(f, New List(Of String)))
+        End Using
+
+        Assert.Equal(src, File.ReadAllText(Path.Combine(dst, "docs", "バックアップ(BT)", "a.txt")))
+        Assert.Equal(pic, File.ReadAllText(Path.Combine(dst, "pics", "バックアップ(BT)", "a.txt")))
+        Assert.Equal("/old", File.ReadAllText(Path.Combine(dst, "ドラッグ＆ドロップ", "バックアップ(BT)", "old", "a.txt")))
+        Assert.Equal("1.0.8.0", Ac.Vrsn)
+    End Sub
+
+    ' 1.0.2.2 settings: a .btBuf file left in the destination by a failed temporary save is moved
+    ' alone, without its suffix, under ver1023_一時ファイル_…; the files beside it stay.
+    <Fact>
+    Public Sub Upgrade1022MovesLeftoverBtBufAlone()
+        WriteOld("1.0.2.2")
+        Dim bk As String = Path.Combine(dst, "docs", "バックアップ(BT)")
+        Directory.CreateDirectory(bk)
+        File.WriteAllText(Path.Combine(bk, "a.txt"), "a")
+        File.WriteAllText(Path.Combine(bk, "b.txt.btBuf"), "b")
+
+        Using f As New VupFrm
+            Assert.Equal(DialogResult.Yes, Drive(f, New List(Of String)))
+        End Using
+
+        Assert.Equal("a", File.ReadAllText(Path.Combine(bk, "a.txt")))
+        Assert.False(File.Exists(Path.Combine(bk, "b.txt.btBuf")))
+        Dim mv As String = Directory.GetDirectories(Path.Combine(dst, "docs"), "ver1023_一時ファイル_*").Single
+        Assert.Equal("b", File.ReadAllText(Path.Combine(mv, "バックアップ(BT)", "b.txt")))
+    End Sub
+
     ' Settings newer than the program: nothing is converted, the files are moved aside into a
     ' folder named after the version, an error box says so, and the answer is No (the start ends).
     <Fact>
