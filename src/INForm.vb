@@ -220,7 +220,7 @@ Friend Class INForm
         RaiseEvent Canceled()
     End Sub
     Private Sub LSLnk_Clicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LSLnk.Click
-        Using p As New Diagnostics.Process
+        Using p As New Process
             Try
                 With p
                     With .StartInfo

@@ -2,7 +2,8 @@
 ' SHFileOperation (copy; delete, with FOF_ALLOWUNDO to the desktop's trash folder
 ' ~/.local/share/Trash standing for the recycle bin), SHGetFileInfo, ExtractIconEx, DestroyIcon,
 ' AssocQueryString (the associated program is the desktop opener xdg-open) and ShellExecute
-' (starts the process; "explorer.exe /select,item" opens the item's folder).
+' (starts the process through stubs/Process.vb; "explorer.exe /select,item" opens the item's
+' folder, and the opener's document is opened as a path).
 Option Compare Text
 
 Imports System.IO
@@ -179,6 +180,8 @@ Partial Public Class NativeMethods
 
     ''' <summary>Starts file (a program, a document or a folder). Above 32 on success, else an SE_ERR code.</summary>
     Public Shared Function ShellExecute(ByVal hwnd As IntPtr, ByVal verb As String, ByVal fn As String, ByVal prm As String, ByVal dir As String, ByVal show As ShCmd) As IntPtr
+        ' The associated program (AssocQueryString's answer) is the opener: its parameter is the document.
+        If prm <> "" AndAlso fn = Opener() Then fn = prm.Trim(""""c) : prm = ""
         Dim si As New ProcessStartInfo With {.UseShellExecute = True, .Arguments = If(prm, ""), .WorkingDirectory = If(dir, "")}
         If fn = "explorer.exe" AndAlso si.Arguments.StartsWith("/select,") Then
             ' The file manager opens the folder holding the item.

@@ -32,8 +32,8 @@ Public Class StartTests
     End Sub
 
     ' Saves the settings and starts the program's parts as Main does after the licence check.
-    Private Sub Start(Optional ByVal auto As Boolean = False)
-        S = New SaokCnf With {.Btp = New BTPath(dst), .Tmp = New BTPath("/dev/shm"), .auto = auto}
+    Private Sub Start(Optional ByVal auto As Boolean = False, Optional ByVal d As String = Nothing)
+        S = New SaokCnf With {.Btp = New BTPath(If(d, dst)), .Tmp = New BTPath("/dev/shm"), .auto = auto}
         S.ALstSync(New SFinfo(src))
         S.SV()
         Strt(False)
@@ -135,6 +135,29 @@ Public Class StartTests
         Assert.NotEqual(was, CType(xload(GetType(SaokCnf), Scfil), SaokCnf).MB)
     End Sub
 
+    ' Open the backup folder: the tray's item hands the destination E:\bk, as this machine names it
+    ' (<volumes>/E/bk), to the desktop opener, and nothing goes to the error log.
+    <Fact>
+    Public Sub OpenFolderHandsTheDestinationToTheOpener()
+        Dim bin As String = Path.Combine(tmp, "bin"), rec As String = Path.Combine(tmp, "rec"), pth As String = Environment.GetEnvironmentVariable("PATH")
+        Directory.CreateDirectory(bin)
+        Directory.CreateDirectory(Path.Combine(tmp, "vols", "E", "bk"))
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > '" & rec & ".t' && mv '" & rec & ".t' '" & rec & "'" & vbLf)
+        Diagnostics.Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", bin & Path.PathSeparator & pth)
+        Environment.SetEnvironmentVariable("BT_VOLUMES", Path.Combine(tmp, "vols"))
+        Try
+            Start(d:="E:\bk")
+            Click("Bex")
+            WaitFor(Function() File.Exists(rec) OrElse LgLst.Count > 0)
+            Assert.Empty(LgLst)
+            Assert.Equal(Path.Combine(tmp, "vols", "E", "bk"), File.ReadAllText(rec))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", pth)
+            Environment.SetEnvironmentVariable("BT_VOLUMES", Nothing)
+        End Try
+    End Sub
+
     ' Paths handed over by a second start of the program reach this first instance and are backed
     ' up as a drag-and-drop job; the second start itself ends.
     <Fact>
@@ -148,7 +171,7 @@ Public Class StartTests
         Dim first As New WStrtLk()
         GetType(WStrtLk).GetField("oUri", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(first, Path.GetFileNameWithoutExtension(exe) & "_WstLk")
         Assert.True(first.Start())
-        Using p As Process = Process.Start(New ProcessStartInfo("mono", """" & exe & """ """ & f & """") With {.UseShellExecute = False})
+        Using p As Diagnostics.Process = Diagnostics.Process.Start(New ProcessStartInfo("mono", """" & exe & """ """ & f & """") With {.UseShellExecute = False})
             If Not p.WaitForExit(30000) Then p.Kill()
             Assert.Equal(0, p.ExitCode)
         End Using
