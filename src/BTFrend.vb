@@ -90,7 +90,7 @@ Friend Class BTFrend
         Try
             Dim fpsb As String = Cmb(ps, Fn)
             If LSIO.Fexst(fpsb) Then LSIO.SetAt(fpsb, FileAttributes.Normal)
-            Using fs As System.IO.Stream = File.Open(fpsb, FileMode.Create)
+            Using fs As System.IO.Stream = File.Open(NativeMethods.NPs(fpsb), FileMode.Create)
                 Using bw As New BinaryWriter(fs)
                     bw.Write(ps)
                     bw.Write(MyUsr)
@@ -111,7 +111,7 @@ Friend Class BTFrend
     End Function
     Private Shared Function binLD(ByVal ps As String) As KeyValuePair(Of String, String)
         Try
-            Using fs As System.IO.Stream = File.Open(ps, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            Using fs As System.IO.Stream = File.Open(NativeMethods.NPs(ps), FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 Using br As New BinaryReader(fs)
                     While br.PeekChar <> -1
                         Return New KeyValuePair(Of String, String)(br.ReadString, br.ReadString)

@@ -417,12 +417,14 @@ Partial Public Class NativeMethods
             ElseIf volName IsNot Nothing Then
                 volName.Append(Path.GetFileName(di.RootDirectory.FullName.TrimEnd(Path.DirectorySeparatorChar)))
             End If
-            ' Windows names the file systems the program tells apart (BaseM.GetFsys).
+            ' Windows names the file systems the program tells apart (BaseM.GetFsys). A local volume
+            ' of this machine (ext4, overlay, tmpfs, ...) stands for a Windows one, which is NTFS; a
+            ' network volume keeps the name its server gives.
             If fsName IsNot Nothing Then
                 Select Case di.DriveFormat.ToLowerInvariant
                     Case "vfat", "msdos" : fsName.Append("FAT32")
                     Case "ntfs", "ntfs3", "fuseblk" : fsName.Append("NTFS")
-                    Case Else : fsName.Append(di.DriveFormat)
+                    Case Else : fsName.Append(If(di.DriveType = IO.DriveType.Network, di.DriveFormat, "NTFS"))
                 End Select
             End If
             Return True

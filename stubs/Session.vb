@@ -4,10 +4,12 @@
 ' folder (stubs/Kernel32.vb, Vols): a one-letter subfolder that appears or goes is a volume
 ' arriving or removed, and the window's own WndProc gets WM_DEVICECHANGE (DBT_DEVICEARRIVAL /
 ' DBT_DEVICEREMOVECOMPLETE) with a DEV_BROADCAST_VOLUME, on its UI thread. There are no Windows
-' user sessions here: SessionChange delivers WM_WTSSESSION_CHANGE where Windows would on a user
-' switch. SendMessage serves the one message the program sends, WM_SYSCOMMAND / SC_MONITORPOWER
-' "off": the monitor is the host's device, so the request is only recorded (PowerCtl.Asked) and
-' this machine's display is left alone.
+' user sessions here: a subfolder "away" that appears in the volumes folder is the user switched
+' away from the console (another user took it), and its going is the user back; SessionChange
+' delivers WM_WTSSESSION_CHANGE for each, as Windows does on a user switch. SendMessage serves
+' the one message the program sends, WM_SYSCOMMAND / SC_MONITORPOWER "off": the monitor is the
+' host's device, so the request is only recorded (PowerCtl.Asked) and this machine's display is
+' left alone.
 Option Compare Text
 
 Partial Public Class NativeMethods
@@ -36,8 +38,9 @@ Partial Public Class NativeMethods
         Return True
     End Function
 
-    ''' <summary>A volume folder <letter> appeared (arrive) or went.</summary>
+    ''' <summary>A volume folder <letter>, or the session folder "away", appeared (arrive) or went.</summary>
     Private Shared Sub VolMsg(ByVal n As String, ByVal arrive As Boolean)
+        If n = "away" Then SessionChange(If(arrive, 2, 1)) : Exit Sub
         If Not n Like "[A-Z]" OrElse (arrive AndAlso Not IO.Directory.Exists(IO.Path.Combine(Vols, n))) Then Exit Sub
         ' DEV_BROADCAST_VOLUME: dbcv_size, dbcv_devicetype (DBT_DEVTYP_VOLUME), dbcv_reserved, dbcv_unitmask, dbcv_flags
         Dim vol() As Integer = {20, 2, 0, 1 << (AscW(n.ToUpperInvariant) - AscW("A"c)), 0}
@@ -48,7 +51,7 @@ Partial Public Class NativeMethods
     ''' WM_WTSSESSION_CHANGE to the registered window, as Windows sends it on a user switch:
     ''' WTS_CONSOLE_CONNECT (1), WTS_CONSOLE_DISCONNECT (2), ...
     ''' </summary>
-    Friend Shared Sub SessionChange(ByVal code As Integer)
+    Private Shared Sub SessionChange(ByVal code As Integer)
         Post(&H2B1, code, Nothing)
     End Sub
 

@@ -62,12 +62,13 @@ Public Class DeviceTests
         Assert.Equal("a", File.ReadAllText(Path.Combine(vol, "bk", "docs", "バックアップ(BT)", "a.txt")))
     End Sub
 
-    ' Another user takes the console: watching pauses. Back at the console: a start-up run renews it.
+    ' Another user takes the console (the folder "away" appears): watching pauses. Back at the
+    ' console (it goes): a start-up run renews it.
     <Fact>
     Public Sub SessionSwitchPausesAndResumesWatching()
-        NativeMethods.SessionChange(2)
+        Directory.CreateDirectory(Path.Combine(tmp, "vols", "away"))
         WaitFor(Function() Not BWc.Enabled)
-        NativeMethods.SessionChange(1)
+        Directory.Delete(Path.Combine(tmp, "vols", "away"))
         WaitFor(Function() LgLst.Count > 1 AndAlso Not BW.IsBusy AndAlso BWc.Enabled)
         Assert.Equal(BWKinds.Boot, LgLst(0).BJ)
     End Sub

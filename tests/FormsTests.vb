@@ -27,6 +27,7 @@ Public Class FormsTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("BT_VOLUMES", Nothing)
         Directory.Delete(tmp, True)
     End Sub
 
@@ -110,6 +111,21 @@ Public Class FormsTests
         Dim sv As SaokCnf = xload(GetType(SaokCnf), Scfil)
         Assert.False(sv.ALst(0).SubF)
         Assert.Equal(7, sv.ALst(0).DE)
+    End Sub
+
+    ' A new destination on removable volume E: passes the window's checks and OK saves it.
+    <Fact>
+    Public Sub NewDestinationIsSavedByOK()
+        Environment.SetEnvironmentVariable("BT_VOLUMES", Path.Combine(tmp, "vols"))
+        Directory.CreateDirectory(Path.Combine(tmp, "vols", "E", "bk"))
+        S.Tmp = New BTPath("/dev/shm") : S.auto = False
+        Using f As New CFrom(BaseM.Ac, BaseM.S)
+            f.Show()
+            f.Controls.Find("bTbx", True).First.Text = "E:\bk"
+            Assert.Empty(Boxes(Sub() CType(f.Controls.Find("OKBtn", True).First, Button).PerformClick()))
+        End Using
+        Assert.Equal("E:\bk\", S.Btp.Pas)
+        Assert.Equal("E:\bk\", DirectCast(xload(GetType(SaokCnf), Scfil), SaokCnf).Btp.Pas)
     End Sub
 
     <Fact>
