@@ -1317,9 +1317,9 @@ FNF:
             BW.War(jt, "ドラッグ＆ドロップ以外のコマンドを受信しました。(" & ToStrEx(w.Action) & ")", w.OPas, w.Pas)
             Return False
         End If
-        ' This is a case-insensitive prefix test. With the store at "D:\BK", a drop of
-        ' "D:\BK\x.txt" is rejected.
-        If w.Pas.IndexOf(S.Btp.Pas, StringComparison.CurrentCultureIgnoreCase) = 0 Then
+        ' The store itself or anything under it, in either separator, is rejected. With the store at
+        ' "D:\BK", a drop of "D:\BK\x.txt" is rejected.
+        If Contain(S.Btp.Pas, w.Pas) Then
             BW.War(jt, "バックアップ保存先のファイルが指定されました。(" & ToStrEx(w.Action) & ")", w.OPas, w.Pas)
             Return False
         End If

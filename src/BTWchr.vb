@@ -177,7 +177,11 @@ Friend Class BTWchr
     Private Function MStopTQRL(ByVal w As WendMode) As Boolean
         Try
             Monitor.Enter(slo)
-            Dim cnt As Integer = rsv.Count + tq.Count + q.Count
+            ' rsv holds batches of changes; they are checked first so the files are counted as listed.
+            Do While rsv.Count > 0
+                checkq(rsv.Dequeue)
+            Loop
+            Dim cnt As Integer = tq.Count + q.Count
             If cnt = 0 Then Return False
             Select Case w
                 Case WendMode.qry

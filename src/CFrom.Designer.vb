@@ -245,6 +245,7 @@ Partial Class CFrom
         Me.ClientSize = New System.Drawing.Size(621, 472)
         Me.Controls.Add(Me.SplitContainer1)
         Me.HelpButton = True
+        Me.KeyPreview = True
         Me.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.Name = "CFrom"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen

@@ -94,6 +94,8 @@ Partial Friend Class LogItmView
                 Next
             End If
         End With
+        ' Mono applies AutoSizeRowsMode only to rows there when the grid is shown, so these are sized here.
+        DV.AutoResizeRows(DataGridViewAutoSizeRowsMode.AllCellsExceptHeaders)
 
         ' In a custom format, "/" is replaced by the culture's date separator.
         Me.Text = e.Job & e.SDate.ToString(" yyyy/MM/dd HH:mm:ss ", System.Globalization.CultureInfo.CurrentCulture) & e.LStatus
@@ -298,7 +300,7 @@ Partial Friend Class LogItmView
         End If
     End Sub
 
-    Private Sub DV_CellContentDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DV.CellContentDoubleClick
+    Private Sub DV_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DV.CellDoubleClick
         Dim c As DataGridViewCell = DV.Item(e.ColumnIndex, e.RowIndex)
         If c.Value.GetType IsNot GetType(String) Then Exit Sub
         Dim cv As String = c.Value

@@ -94,4 +94,15 @@ Public Class RunTests
         Assert.False(Directory.Exists(dst))
     End Sub
 
+    ' A path handed in (drag and drop) that lies in the destination, as this machine writes it with
+    ' "/", is refused with its warning and nothing is copied.
+    <Fact>
+    Public Sub HandedPathInTheDestinationIsRefused()
+        Dim t1 As String = Path.Combine(dst, "t1")
+        Directory.CreateDirectory(t1) : File.WriteAllText(Path.Combine(t1, "x.txt"), "x")
+        Dim r As BWResault = Run(BWKinds.DD, New Phase(S.AFChk(t1), t1))
+        Assert.Contains("バックアップ保存先のファイルが指定されました。", r.prm.Msg2)
+        Assert.Single(Directory.GetFiles(dst, "x.txt", SearchOption.AllDirectories))
+    End Sub
+
 End Class

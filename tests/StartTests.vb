@@ -179,8 +179,8 @@ Public Class StartTests
         Assert.Equal(BWKinds.DD, LgLst(0).BJ)
         Assert.Equal("d", File.ReadAllText(Directory.GetFiles(dst, "dropped.txt", SearchOption.AllDirectories).Single))
     End Sub
-    ' Exit while automatic backup still holds changes: Ac.EndMode log records them in the log,
-    ' bup backs them up first and then ends.
+    ' Exit while automatic backup still holds changes: Ac.EndMode log records them in the log and
+    ' counts the files, bup backs them up first and then ends.
     <Theory>
     <InlineData(WendMode.log)>
     <InlineData(WendMode.bup)>
@@ -200,13 +200,22 @@ Public Class StartTests
         Start(auto:=True)
         WaitRun(0)
         Assert.True(BWc.Enabled)
-        File.WriteAllText(Path.Combine(src, "new.txt"), "n")
-        Dim q As Object = GetType(BTWchr).GetField("rsv", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(BWc)
-        Dim q2 As Object = GetType(BTWchr).GetField("q", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(BWc)
-        WaitFor(Function() q.Count + q2.Count > 0)
+        For Each n In {"new.txt", "b.txt", "c.txt"} : File.WriteAllText(Path.Combine(src, n), "n") : Next
+        ' Waits until the watcher holds the three changes, which the exit hands on as one batch
+        ' (or, later than that, until they are queued).
+        Dim f As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim q2 As Object = GetType(BTWchr).GetField("q", f).GetValue(BWc)
+        Dim wt As WThread = CType(GetType(BTWchr).GetField("wLst", f).GetValue(BWc), List(Of WThread))(0)
+        Dim ml As List(Of BMsg) = GetType(WThread).GetField("mlst", f).GetValue(wt), sl As Object = GetType(WThread).GetField("Slo", f).GetValue(wt)
+        WaitFor(Function()
+                    SyncLock sl
+                        Return q2.Count = 3 OrElse ml.Select(Function(x) x.Pas).Distinct.Count = 3
+                    End SyncLock
+                End Function)
         Click("AE")
         If m = WendMode.log Then
             Assert.Equal("自動バックアップ・未送信", LgLst(0).Job)
+            Assert.Equal("3件発生", LgLst(0).GetValue("データ"))
             Assert.Contains(LgLst(0).Jobs.OfType(Of LFitm), Function(j) j.Tar.EndsWith("new.txt") OrElse j.Bup.EndsWith("new.txt"))
             Assert.False(File.Exists(Path.Combine(dst, "docs", "バックアップ(BT)", "new.txt")))
         Else
