@@ -283,14 +283,9 @@ Partial Public Class NativeMethods
 #End Region
 
 #Region "世代タグ"
-    ''' <summary>"＜BT003＞..." の世代番号。タグが無ければ 0。</summary>
+    ''' <summary>"＜BT003＞..." の世代番号。タグが無ければ 0（VupFrm.GetSK と同じ規則）。</summary>
     Public Shared Function GetSKC(ByVal fn As String) As Integer
-        If Not fn.StartsWith("＜BT", StringComparison.CurrentCultureIgnoreCase) Then Return 0
-        Dim si As Integer = fn.IndexOf("＞")
-        If si < 0 Then Return 0
-        Dim t As String = fn.Substring(3, si - 3)
-        If Not IsNumeric(t) Then Return 0
-        Return CInt(t)
+        Return VupFrm.GetSK(fn)
     End Function
 
     ''' <summary>世代フォルダ名：1 → "＜BT001＞"</summary>

@@ -1477,7 +1477,7 @@ Partial Public Class VupFrm
     ''' three characters. Example: "＜BT003＞a.txt" gives 3. No prefix, no closing "＞" or a
     ''' non-numeric middle gives 0.
     ''' </summary>
-    Private Shared Function GetSK(ByVal fn As String) As Integer
+    Friend Shared Function GetSK(ByVal fn As String) As Integer
         If Not fn.StartsWith("＜BT", StringComparison.CurrentCultureIgnoreCase) Then Return 0
         Dim si As Integer = fn.IndexOf("＞")
         If si < 0 Then Return 0
