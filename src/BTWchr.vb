@@ -177,7 +177,8 @@ Friend Class BTWchr
     Private Function MStopTQRL(ByVal w As WendMode) As Boolean
         Try
             Monitor.Enter(slo)
-            ' rsv holds batches of changes; they are checked first so the files are counted as listed.
+            ' rsv holds batches of changes; they are checked here, before LastBup and LastLog, so the
+            ' files are counted as they are then listed.
             Do While rsv.Count > 0
                 checkq(rsv.Dequeue)
             Loop
@@ -216,11 +217,7 @@ Friend Class BTWchr
     ''' the result tells whether anything was sent.
     ''' </summary>
     Private Function LastBup() As Boolean
-
-        Do While rsv.Count > 0
-            checkq(rsv.Dequeue)
-        Loop
-        ' Only tqAdd adds to tq, and always as WTcmd, so this cast holds.
+        ' MStopTQRL has already checked rsv. Only tqAdd adds to tq, and always as WTcmd, so this cast holds.
         For Each w As WTcmd In tq
             If Not Me.Contain(Me.q, w) Then Me.q.Enqueue(w)
         Next
@@ -233,10 +230,7 @@ Friend Class BTWchr
         Return lst.Count > 0
     End Function
     Private Sub LastLog(ByVal c As Integer)
-        ' rsv is checked first so its changes show up in the log as held or unsent.
-        Do While rsv.Count > 0
-            checkq(rsv.Dequeue)
-        Loop
+        ' MStopTQRL has already checked rsv, so its changes show up here as held or unsent.
         Dim lg As New LogItm("自動バックアップ・未送信", "自動バックアップ停止により実施できなかったファイルです", c & "件発生", "", "")
         lg.Status = Jstatus.Wrr
         For Each w As WTcmd In tq
