@@ -218,6 +218,7 @@ Public Class CFrom
     Private Sub CFrom_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         If e.KeyCode = Keys.F1 Then
             CnfDlg_HelpButtonClicked()
+            e.Handled = True
         End If
     End Sub
 

@@ -113,6 +113,19 @@ Public Class FormsTests
         Assert.Equal(7, sv.ALst(0).DE)
     End Sub
 
+    ' F1 released in the target list reaches the window first (KeyPreview), then the list itself.
+    <Fact>
+    Public Sub F1InTheTargetListOpensOneHelpWindow()
+        Using f As New CFrom(BaseM.Ac, BaseM.S)
+            Dim p As Cnf2_SFcnf = OpenPage(f)
+            Dim m As Message = Message.Create(p.LV.Handle, &H101, New IntPtr(Keys.F1), IntPtr.Zero)
+            GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p.LV, New Object() {m})
+            Dim h As List(Of HlpFrm) = Application.OpenForms.OfType(Of HlpFrm).ToList
+            h.ForEach(Sub(w) w.Close())
+            Assert.Equal(1, h.Count)
+        End Using
+    End Sub
+
     ' A new destination on removable volume E: passes the window's checks and OK saves it.
     <Fact>
     Public Sub NewDestinationIsSavedByOK()
