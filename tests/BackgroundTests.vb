@@ -57,9 +57,9 @@ Public Class BackgroundTests
     ''' <summary>
     ''' Runs act while a timer answers the modal windows it opens: a file dialog gets the path
     ''' [to] and Save, a folder dialog the folder [to] and OK, a TSRCFrm takes generation 1 and OK,
-    ''' and message boxes are closed. Returns the titles of the message boxes.
+    ''' and message boxes are closed (answered Cancel/No). Returns the titles of the message boxes.
     ''' </summary>
-    Private Shared Function Answer(ByVal act As Action, ByVal [to] As String) As List(Of String)
+    Friend Shared Function Answer(ByVal act As Action, Optional ByVal [to] As String = Nothing) As List(Of String)
         Dim seen As New List(Of String)
         Using t As New Windows.Forms.Timer With {.Interval = 100}
             AddHandler t.Tick, Sub()

@@ -40,24 +40,6 @@ Public Class FormsTests
         Return Nothing
     End Function
 
-    ''' <summary>
-    ''' Runs act while a timer closes every modal box it raises (MessageBox answers Cancel/No),
-    ''' and returns the titles of the boxes shown.
-    ''' </summary>
-    Private Shared Function Boxes(ByVal act As Action) As List(Of String)
-        Dim seen As New List(Of String)
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-                                       If f.Modal Then seen.Add(f.Text) : f.Close()
-                                   Next
-                               End Sub
-            t.Start()
-            act()
-        End Using
-        Return seen
-    End Function
-
     ''' <summary>The settings window on screen with its target page selected.</summary>
     Private Shared Function OpenPage(ByVal f As CFrom) As Cnf2_SFcnf
         f.Show()
@@ -135,7 +117,7 @@ Public Class FormsTests
         Using f As New CFrom(BaseM.Ac, BaseM.S)
             f.Show()
             f.Controls.Find("bTbx", True).First.Text = "E:\bk"
-            Assert.Empty(Boxes(Sub() CType(f.Controls.Find("OKBtn", True).First, Button).PerformClick()))
+            Assert.Empty(BackgroundTests.Answer(Sub() CType(f.Controls.Find("OKBtn", True).First, Button).PerformClick()))
         End Using
         Assert.Equal("E:\bk\", S.Btp.Pas)
         Assert.Equal("E:\bk\", DirectCast(xload(GetType(SaokCnf), Scfil), SaokCnf).Btp.Pas)
@@ -147,11 +129,11 @@ Public Class FormsTests
             p.LoadLst()
             p.FixHDD = True
             Dim r As Boolean
-            Assert.Single(Boxes(Sub() r = p.Chk(Path.Combine(tarA, "bk"))))
+            Assert.Single(BackgroundTests.Answer(Sub() r = p.Chk(Path.Combine(tarA, "bk"))))
             Assert.False(r)
-            Assert.Single(Boxes(Sub() r = p.Chk(Path.Combine(tmp, "src"))))
+            Assert.Single(BackgroundTests.Answer(Sub() r = p.Chk(Path.Combine(tmp, "src"))))
             Assert.False(r)
-            Assert.Empty(Boxes(Sub() r = p.Chk(Path.Combine(tmp, "dest"))))
+            Assert.Empty(BackgroundTests.Answer(Sub() r = p.Chk(Path.Combine(tmp, "dest"))))
             Assert.True(r)
         End Using
     End Sub
@@ -161,9 +143,9 @@ Public Class FormsTests
         Using p As New Cnf2_SFcnf
             p.LoadLst()
             Dim r As Boolean
-            Assert.Equal("一時退避する場所　不整合", Assert.Single(Boxes(Sub() r = p.Schk(Path.Combine(tarA, "t"), "一時退避する場所"))))
+            Assert.Equal("一時退避する場所　不整合", Assert.Single(BackgroundTests.Answer(Sub() r = p.Schk(Path.Combine(tarA, "t"), "一時退避する場所"))))
             Assert.False(r)
-            Assert.Single(Boxes(Sub() r = p.Schk(tmp, "一時退避する場所")))
+            Assert.Single(BackgroundTests.Answer(Sub() r = p.Schk(tmp, "一時退避する場所")))
             Assert.False(r)
             Assert.True(p.Schk(Path.Combine(tmp, "t"), "一時退避する場所"))
         End Using
@@ -177,7 +159,7 @@ Public Class FormsTests
         Using p As New Cnf2_SFcnf
             p.LoadLst()
             Dim r As Boolean
-            Assert.Equal("タイトル　重複", Assert.Single(Boxes(Sub() r = p.Chk(Path.Combine(tmp, "dest")))))
+            Assert.Equal("タイトル　重複", Assert.Single(BackgroundTests.Answer(Sub() r = p.Chk(Path.Combine(tmp, "dest")))))
             Assert.False(r)
             Assert.True(p.LV.Items(2).Selected)
         End Using
@@ -190,7 +172,7 @@ Public Class FormsTests
             p.LoadLst()
             p.FixHDD = False
             Dim r As Boolean
-            Assert.Single(Boxes(Sub() r = p.Chk(Path.Combine(tmp, "dest"))))
+            Assert.Single(BackgroundTests.Answer(Sub() r = p.Chk(Path.Combine(tmp, "dest"))))
             Assert.True(r)
             With DirectCast(p.LV.Items(0), LVitm)
                 Assert.False(.sf.SKTrsh)
