@@ -714,9 +714,11 @@ ERR:
                 End If
             Case 1
                 preMBackF(bf, c.m.Pas, dmk)
+                Return 1
             Case 2
                 Mi.SetBlst(c.op.ID, Faction.MMov, c.b.Pas, c.m.Pas)
                 preMBackF(bf, c.m.Pas, dmk)
+                Return 2
             Case Else
                 preMBackF(bf, c.m.Pas, dmk)
                 Return -1
@@ -774,7 +776,7 @@ ERR:
                 preMBackD(bf, c.m.Pas, dmk)
                 Return 1
             Case 2
-                If Not preMBackD(bf, c.b.Pas, dmk) Then
+                If Not preMBackD(bf, c.m.Pas, dmk) Then
                     Return -1
                 End If
                 Mi.SetBlst(c.op.ID, Faction.MMov, ED(c.b.Pas), ED(c.m.Pas))
@@ -839,9 +841,11 @@ ERR:
                 End If
             Case 1
                 preMBackF(bf, c.m.Pas, dmk)
+                Return 1
             Case 2
                 Mi.SetBlst(c.op.ID, Faction.MRen, c.b.Pas, c.m.Pas)
                 preMBackF(bf, c.m.Pas, dmk)
+                Return 2
             Case Else
                 preMBackF(bf, c.m.Pas, dmk)
                 Return -1
@@ -900,7 +904,7 @@ ERR:
                 preMBackD(bf, c.m.Pas, dmk)
                 Return 1
             Case 2
-                If Not preMBackD(bf, c.b.Pas, dmk) Then
+                If Not preMBackD(bf, c.m.Pas, dmk) Then
                     Return -1
                 End If
                 Mi.SetBlst(c.op.ID, Faction.MRen, ED(c.b.Pas), ED(c.m.Pas))
