@@ -455,8 +455,9 @@ Public Class BTFobj
 	Public Sub New(ByVal ps As String)
 		Me._Pas = ps
 		Me._SPas = NativeMethods.GetShortpas(ps)
-		' Only the Directory bit of the attributes decides Dir.
-		Me._Dir = (CType((LSIO.GetAt(ps)), FileAttributes) And FileAttributes.Directory) = FileAttributes.Directory
+		' A negative attribute value gives False. Otherwise only the Directory bit of the attributes decides Dir.
+		Dim at As Integer = CInt(LSIO.GetAt(ps))
+		Me._Dir = at >= 0 AndAlso (CType(at, FileAttributes) And FileAttributes.Directory) = FileAttributes.Directory
 	End Sub
 	''' <summary>
 	''' ディレクトリかどうか指定
