@@ -354,8 +354,8 @@ FNF:
     End Function
     ''' <summary>
     ''' Returns True to keep enumerating. The codes listed below end the enumeration quietly. In-use
-    ''' and access-denied errors are logged as warnings and return True. Any other error ends it
-    ''' without a warning.
+    ''' and access-denied errors are logged as warnings and return True. Any other error is
+    ''' rethrown to the caller.
     ''' </summary>
     Private Function FNF(ByVal title As String, ByRef sh As SafeFindHandle, ByRef fa As WIN32_FIND_DATA, ByRef ps As String) As Boolean
         If BW.CancellationPending Then Return False                 '中断判定
@@ -396,6 +396,7 @@ FNF:
 
         Catch ex As Exception
             'その他の例外
+            Throw
         End Try
 
         Return False
@@ -863,6 +864,7 @@ FNF:
                     BW.MU()
                 End If
             End If
+            c = 1
 
         End If
 
@@ -971,6 +973,7 @@ FNF:
                     BW.MU()
                 End If
             End If
+            fn = 1
         End If
 
         If Not BW.PCan Then
@@ -1381,7 +1384,7 @@ FNF:
         If Not GetDDTItems(td) Then Return False                    '対象リスト取得(バックアップ除外を確認)
 
         If BW.PCan Then Return False
-        BW.Prg(jt, WCStat.Pre, "バックアップ済みファイル一覧の取得中", td.Pas)
+        BW.Prg(jt, WCStat.Pre, "バックアップ済みファイル一覧の取得中", b.Pas)
         If Not GetBItems(b) Then Return False                       '保存先一覧取得
 
         If BW.PCan Then Return False
@@ -1640,12 +1643,14 @@ FNF:
             PintT(sf)                                                   '指定待機管理
             If UEQ(b, t) Then
                 JBCpy(b, t)
+            Else
                 BW.MU()
             End If
         Else                                            '一致する自動設定がなかったら
             PintT()                                                   '指定待機管理
             If UEQ(b, t) Then
                 JBCpy(b, t)
+            Else
                 BW.MU()
             End If
         End If
