@@ -111,12 +111,12 @@ Friend Class BTWchr
         Try
             Monitor.Enter(slo)
             ' Sleeps while nothing is pending, queued or held and no stop has been requested.
-            Do While Not moxt AndAlso rsv.Count = 0 AndAlso q.Count = 0 AndAlso tq.Count = 0
+            Do While Not moxt AndAlso mon Is Thread.CurrentThread AndAlso rsv.Count = 0 AndAlso q.Count = 0 AndAlso tq.Count = 0
                 Monitor.Wait(slo)
             Loop
             ' Returning False ends MLoop. Anything still pending stays for MStopTQRL or MStop to
             ' send or log.
-            If moxt = True Then Return False
+            If moxt = True OrElse mon IsNot Thread.CurrentThread Then Return False
             Do While rsv.Count > 0
                 checkq(rsv.Dequeue)
             Loop
@@ -161,7 +161,13 @@ Friend Class BTWchr
         End If
     End Sub
     Private Sub MonStop()
-        moxt = True
+        Monitor.Enter(slo)
+        Try
+            moxt = True
+            Monitor.PulseAll(slo)
+        Finally
+            Monitor.Exit(slo)
+        End Try
     End Sub
 
     Friend Function MonEnd(ByVal w As WendMode) As Boolean
@@ -374,6 +380,10 @@ Friend Class BTWchr
         For Each i In wLst
             If i.ID = w.SF.ID Then
                 If i.Enabled Then i.WStop()
+                RemoveHandler i.Change, AddressOf OnChanged
+                RemoveHandler i.Wrning, AddressOf OnWrning
+                RemoveHandler i.Err, AddressOf OnErr
+                i.Dispose()
                 wLst.Remove(i)
                 Exit For
             End If
