@@ -156,7 +156,7 @@ Friend Class LVitm
         If sf_.SysF = bool Then Exit Sub
 
         sf_.SysF = bool
-        If bool Then
+        If bool AndAlso sf_.Dir Then
             SubItems(3).Text = "●"
         Else
             SubItems(3).Text = " "
@@ -169,7 +169,7 @@ Friend Class LVitm
         If sf_.HidF = bool Then Exit Sub
 
         sf_.HidF = bool
-        If bool Then
+        If bool AndAlso sf_.Dir Then
             SubItems(4).Text = "●"
         Else
             SubItems(4).Text = " "
@@ -182,7 +182,7 @@ Friend Class LVitm
         If sf_.Filtr = value Then Exit Sub
 
         sf_.Filtr = value
-        If sf_.Filtr <> "*" Then
+        If sf_.Dir AndAlso sf_.Filtr <> "*" Then
             SubItems(5).Text = "●"
         Else
             SubItems(5).Text = " "
@@ -314,7 +314,7 @@ Friend Class LVitm
         mf = True
 
         ' exFltrs are kept by ExClear, so the mark stays while any remain.
-        If sf_.exFltrs.Count = 0 Then SubItems(6).Text = " "
+        EXmrk()
 
     End Sub
 
