@@ -272,7 +272,7 @@ Friend Class DKFrm
             If Not DayDelDir(tnd.Name) Then tnd.Remove()
         End If
         tnd = Nothing
-        If TV.Nodes.Count = 0 Then LV.Clear()
+        If TV.Nodes.Count = 0 Then LV.Items.Clear()
     End Sub
 
     ''' <summary>
@@ -343,7 +343,7 @@ NXI:
         Next
         If bi > s.Length - 2 Then Return Nothing
 
-        Dim dp As String = ps.Substring(0, ps.IndexOf(s(bi + 1)) + Len(s(bi + 1)))
+        Dim dp As String = String.Join("\", s, 0, bi + 2)
         ' Searches Name keys at every depth and takes the first match.
         Dim tns() As TreeNode = TV.Nodes.Find(dp, True)
         If tns.Length = 0 Then Return Nothing
