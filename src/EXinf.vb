@@ -408,7 +408,7 @@ Friend Class EXinf
                     End Try
                     Me.Cursor = Cursors.Default
                 End If
-                Me.SLbl.Text = DirectCast(.Tag, sset).Msg
+                Me.SLbl.Text = If(.Tag Is Nothing, "", DirectCast(.Tag, sset).Msg)
 
                 ' Only non-root nodes can be excluded. Restore and clear-all belong to EXTV
                 ' selections.
@@ -449,7 +449,7 @@ Friend Class EXinf
                     End Try
                     Me.Cursor = Cursors.Default
                 End If
-                Me.SLbl.Text = DirectCast(.Tag, sset).Msg
+                Me.SLbl.Text = If(.Tag Is Nothing, "", DirectCast(.Tag, sset).Msg)
 
                 Me.EXadBtn.Enabled = False
                 ' Only top-level excluded entries can be restored.
@@ -508,13 +508,13 @@ Friend Class EXinf
         Try
             ' Folder and file counts come back through the ByRef fields of Me.sz. The worker is
             ' passed in as well. This runs off the UI thread, so label updates go through ssLblUD.
-            Me.sz.sz = LSIO.GetsfSize(Me.L.sf, Me.L.sf.Btp.Pas, Me.sz.cfo, Me.sz.cfl, ssBGW)
+            Me.sz.sz = LSIO.GetsfSize(Me.L.sf, Me.L.sf.Btp.Pas, Me.sz.cfo, Me.sz.cfl, DirectCast(sender, BackgroundWorker))
         Catch ex As Exception
             ' Rethrown so the error reaches RunWorkerCompleted as e.Error instead of being
             ' swallowed here.
             Throw
         End Try
-        If ssBGW.CancellationPending Then
+        If DirectCast(sender, BackgroundWorker).CancellationPending Then
             e.Cancel = True
         Else
             ' Stored only when the count ran to the end and no count was stored before, so a
