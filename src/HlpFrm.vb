@@ -83,7 +83,7 @@ Friend Class HlpFrm
 
     Private Sub zmoBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles zmoBtn.Click
         '縮小（ズームアウト）
-        zm -= 25
+        If zm > 25 Then zm -= 25
 
         Zmadd()
     End Sub
@@ -97,7 +97,7 @@ Friend Class HlpFrm
 
         ' Body is Nothing until a document loads; the label still shows the new value, and
         ' DocumentCompleted applies it later.
-        If brwsr.Document.Body Is Nothing Then Exit Sub
+        If brwsr.Document Is Nothing OrElse brwsr.Document.Body Is Nothing Then Exit Sub
 
         Dim zstr = Split(brwsr.Document.Body.Style, ";")
 
