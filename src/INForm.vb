@@ -27,7 +27,9 @@ Friend Class INForm
         Me.HlpPbx.Hide()
         Me.LSLnk.Hide()
         Me.CanBtn.Hide()
+        Dim oldBg As Image = Me.BackgroundImage
         Me.BackgroundImage = bgi()
+        If oldBg IsNot Nothing Then oldBg.Dispose()
         AddHandler Me.Paint, AddressOf INForm_Paint
         Me.Show()
         Me.Activate()
@@ -76,12 +78,17 @@ Friend Class INForm
                     End If
                 End If
                 .Save()
-                Return CType(OImg.Clone(), Image)
+                Return OImg
             End With
         End Using
     End Function
     Private Sub tmr_tick(ByVal sender As System.Object, ByVal e As System.EventArgs) '処理を行う場所　↑必ずSender As Object, E As EventArgs でないとエラーが発生するので注意
-        OPChng()
+        If OPChng() Then
+            Dim t As Timer = CType(sender, Timer)
+            t.Stop()
+            t.Dispose()
+            If t Is spt Then spt = Nothing
+        End If
     End Sub
     Private Function OPChng() As Boolean
         If Me.InvokeRequired Then
@@ -142,7 +149,9 @@ Friend Class INForm
     Private Sub SetBT()
         Me.SuspendLayout()
         Me.CanBtn.Hide()
+        Dim oldBg As Image = Me.BackgroundImage
         Me.BackgroundImage = bgi()
+        If oldBg IsNot Nothing Then oldBg.Dispose()
         Me.ResumeLayout()
     End Sub
     Private Sub SetBTO()
