@@ -585,7 +585,11 @@ NxFe:
                 ' Example: aps C:\src\Docs, mps E:\bk\Docs. Docs gets the copied attributes,
                 ' but the parents src and bk differ in name, so AtCpy leaves bk as created.
                 ' Recursion stops at IsRoot(mps).
-                If LDps(aps) Or LDps(mps) Then Return MD(aps, mps) Else Return MD(dr(aps), dr(mps)) AndAlso MD(aps, mps)
+                If LDps(aps) Or LDps(mps) Then Return MD(aps, mps)
+                If Not MD(dr(aps), dr(mps)) Then Return False
+                If CreateDirectory(mps, IntPtr.Zero) Then Return AtCpy(aps, mps)
+                i = Marshal.GetHRForLastWin32Error
+                If i = -2147024713 Then Return AtCpy(aps, mps)
         End Select
         Marshal.ThrowExceptionForHR(i)
     End Function
@@ -601,7 +605,12 @@ NxFe:
                 If IsNull(ps) Then Return False
                 ' Missing parents are created recursively from the top down before ps is tried
                 ' again.
-                If LDps(ps) Then Return BMD(ps) Else If BMD(dr(ps)) Then Return BMD(ps)
+                If LDps(ps) Then Return BMD(ps)
+                If BMD(dr(ps)) Then
+                    If CreateDirectory(ps, IntPtr.Zero) Then Return True
+                    i = Marshal.GetHRForLastWin32Error
+                    If i = -2147024713 Then Return True
+                End If
         End Select
         Marshal.ThrowExceptionForHR(i)
         Return False
@@ -657,8 +666,8 @@ NxFe:
                 Dim lsd As List(Of String)
                 lsf = New List(Of String)
                 lsd = New List(Of String)
-                ' GetFObjs does not list Thumbs.db, so that file is never deleted by this
-                ' step.
+                ' GetFObjs does not list Thumbs.db, so that file is deleted separately
+                ' after this step.
                 If GetFObjs(bps, lsf, lsd) Then
                     For j As Integer = 0 To lsf.Count - 1
                         If Not DelF(lsf.Item(j)) Then Return False
@@ -671,7 +680,9 @@ NxFe:
                     lsd.Clear()
                     lsd = Nothing
                 End If
-                Return DelD(bps)
+                If Fexst(Cmb(bps, "Thumbs.db")) Then DelF(Cmb(bps, "Thumbs.db"))
+                If RemoveDirectory(bps) Then Return True
+                i = Marshal.GetHRForLastWin32Error
             Case COR_E_DIRECTORYNOTFOUND, COR_E_FILENOTFOUND, STG_E_PATHNOTFOUND, COR_E_PATHTOOLONG, COR_E_EPATHDENYED
                 Return Not LDps(bps) OrElse DelD(bps)
             Case COR_E_ACCESSDENIED
