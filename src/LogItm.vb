@@ -56,9 +56,9 @@ Public Class LogItm
             ' Anything under one second, including a negative span, gives a fixed label instead of
             ' zero parts.
             If ts.TotalSeconds < 1 Then Return "(1秒未満)"
-            ' Hours is only the 0-23 part of the span, so a 26-hour job shows as 2時間. Parts that
+            ' Hours includes whole days, so a 26-hour job shows as 26時間. Parts that
             ' are zero are left out: 1h 0m 5s gives "(1時間5秒)" and exactly 2 minutes gives "(2分)".
-            Dim hs As Integer = ts.Hours
+            Dim hs As Integer = CInt(Math.Floor(ts.TotalHours))
             Dim ms As Integer = ts.Minutes
             Dim ss As Double = ts.Seconds
             Return "(" & If(hs > 0, hs & "時間", "") & If(ms > 0, ms & "分", "") & If(ss > 0, ss & "秒)", ")")
