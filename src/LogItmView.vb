@@ -129,7 +129,7 @@ Partial Friend Class LogItmView
         If Not c.Selected Then DV.ClearSelection() : c.Selected = True
 
         m = Nothing : XMenu.Tag = Nothing
-        CMStrp.Visible = False : BVwMenu.Visible = False : TVwMenu.Visible = False : XMenu.Visible = False
+        CMspltr.Visible = False : BVwMenu.Visible = False : TVwMenu.Visible = False : XMenu.Visible = False
 
         ' The copy items stay visible. The location and exclusion items appear only for a single
         ' selected LFitm cell.
@@ -143,7 +143,9 @@ Partial Friend Class LogItmView
         If t Then
             If S Is Nothing Then Return
             If l.Tar.StartsWith(S.Btp.Pas) Then
-                XMenu.Visible = S.GetTps(l.Tar, CStr(XMenu.Tag))
+                Dim tg As String = Nothing
+                XMenu.Visible = S.GetTps(l.Tar, tg)
+                XMenu.Tag = tg
             Else
                 XMenu.Visible = True
                 ' Tag carries the path to the exclusion handlers, and Nothing makes them do
@@ -331,7 +333,7 @@ Partial Friend Class LogItmView
             Dim p As Integer = msg.IndexOf("<システムメッセージ>", StringComparison.CurrentCultureIgnoreCase)
             ' The marker is 11 characters long. p + 12 also drops the character after it, and p -
             ' 1 drops the one before it.
-            If p >= 0 Then msg = msg.Substring(0, p - 1) & vbCrLf & ">>" & msg.Substring(p + 12)
+            If p >= 0 Then msg = msg.Substring(0, Math.Max(p - 1, 0)) & vbCrLf & ">>" & msg.Substring(Math.Min(p + 12, msg.Length))
             msgb &= "[" & row.Cells(0).Value.ToString & "]" & msg & vbCrLf & vbCrLf
         Next
         Try
