@@ -66,7 +66,7 @@ Public Class MiLst
     Friend Function NxActv() As Boolean
         SyncLock SLO : For i As Integer = 0 To BFLst.Count - 1
                 Dim w As Wcmd = BFLst(i)
-                If w.Action <> Faction.MCpy OrElse w.Action <> Faction.MMov OrElse w.Action = Faction.MRen Then Return True
+                If w.Action <> Faction.MCpy AndAlso w.Action <> Faction.MMov AndAlso w.Action <> Faction.MRen Then Return True
             Next : End SyncLock
         Return False
     End Function
@@ -119,6 +119,7 @@ Public Class MiLst
     Friend Function Msg(ByVal i As Integer) As String
         Dim x As Integer, y As Integer
         Dim sb As New StringBuilder
+        SyncLock SLO
         For Each m In WLst
             If m.Action = Faction.MCpy OrElse m.Action = Faction.MMov OrElse m.Action = Faction.MRen Then
                 x += 1
@@ -136,5 +137,6 @@ Public Class MiLst
             End If
         Next
         Return x.ToString("0件") & i.ToString("(内今回追加分：0件)") & y.ToString("処理中追加：0件") & (WLst.Count + BFLst.Count).ToString("　合計：0件") & If(sb.Length > 0, vbCrLf & "－追加された処理－" & vbCrLf & sb.ToString, "")
+        End SyncLock
     End Function
 End Class
