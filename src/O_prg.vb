@@ -20,6 +20,7 @@ Public Class O_prg
     ''' </summary>
     Friend Sub R(ByVal c As BWPrgre)
         Try
+            Dim wasPre As Boolean = pre
             pre = c.FCount = 0
             If pre = True Then
                 If blrct.X >= 276 Then
@@ -36,7 +37,7 @@ Public Class O_prg
             Else
                 If c.Total = 0 Then Exit Sub
                 brrct.Width = c.Par * 3
-                If srct.Width = brrct.Width Then Exit Sub
+                If srct.Width = brrct.Width AndAlso Not wasPre Then Exit Sub
                 ' A source X of 300 - width takes the right-hand slice of the bar image.
                 srct.X = 300 - brrct.Width
                 srct.Width = brrct.Width
