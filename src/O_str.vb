@@ -1,4 +1,4 @@
-Option Compare Text
+Option Compare Binary
 
 Public Class O_str
     Public Sub New()
