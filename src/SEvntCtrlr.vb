@@ -32,12 +32,12 @@ Friend Class WStrtLk
             Catch sbx As Runtime.Remoting.RemotingException
                 '                       ClntStrt()失敗なのです。
             Catch exx As Exception
-                Dim lox As New LogItm(exx, "2重起動確認　失敗", "二重認証で例外が発生しました。", pNm & vbCrLf & oUri & ags.ToString, "ClntStrt")
+                Dim lox As New LogItm(exx, "2重起動確認　失敗", "二重認証で例外が発生しました。", pNm & vbCrLf & oUri & String.Join(" ", ags), "ClntStrt")
                 ELgADD(lox)
             End Try
             Return False
         Catch ex As Exception
-            Dim lgr As New LogItm(ex, "2重起動確認　失敗", "初動認証で例外が発生しました。", pNm & vbCrLf & oUri & ags.ToString, "SvrStrt")
+            Dim lgr As New LogItm(ex, "2重起動確認　失敗", "初動認証で例外が発生しました。", pNm & vbCrLf & oUri & String.Join(" ", ags), "SvrStrt")
             ELgADD(lgr)
         End Try
         '                       SvrStrt()完了なのです。
