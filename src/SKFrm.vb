@@ -340,7 +340,7 @@ Friend Class SKFrm
         n = Nothing
 
         If TV.Nodes.Count = 0 Then
-            LV.Clear()
+            LV.Items.Clear()
         End If
 
     End Sub
@@ -466,6 +466,7 @@ Friend Class SKFrm
     End Function
     Private Sub Fbgw_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles Fbgw.DoWork
         Dim fcnt As Integer = 0
+        pg = 0
 
         If TV.Nodes.Count < 1 Then
             Exit Sub
@@ -578,6 +579,7 @@ Friend Class SKFrm
                         If eF Then Continue For
 
 
+                        FindCnt += 1
                         Dim x As New TreeNode(B.nm)
                         x.Name = f.Pas
                         x.ContextMenuStrip = TVMS
