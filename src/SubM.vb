@@ -122,7 +122,7 @@ Friend Class BWrkr
                 Select Case j.jb
                     Case BWPhase.DD, BWPhase.Auto, BWPhase.DE, BWPhase.Mi_pre, BWPhase.Mi_nx
                     Case Else
-                        If j.Sid < 0 OrElse i.Sid = j.Sid Then x.Add(i)
+                        If j.Sid < 0 OrElse i.Sid = j.Sid Then x.Add(i) : Exit For
                 End Select
 
             Next
@@ -148,21 +148,21 @@ Friend Class BWrkr
         If Not init(e.Argument) Then ptr.Stop() : e.Result = pres : Exit Sub
         Dim act As Boolean
         Dim cp As New CPool
-        Dim st As Integer = 0
+        Dim st As Integer = -1
         For i = 0 To Args.jobs.Count - 1
             ' Jobs before the first Mi_nx are prepared now. st marks where the second pass starts
-            ' and stays 0 when there is no Mi_nx.
+            ' and stays -1 when there is no Mi_nx.
             If Args.jobs(i).jb = BWPhase.Mi_nx Then st = i : Exit For
             If Not PreStart(Args.jobs(i), cp, act) Then Exit For
         Next
         F = New BTFO(Me, pres.lg.FName, cp)
-        If F.Start Then
+        If F.Start AndAlso st >= 0 Then
             For i = st To Args.jobs.Count - 1
                 If Not PreStart(Args.jobs(i), cp, False) Then Exit For
             Next
 
+            F.Start()
         End If
-        F.Start()
         If F.FiLgs IsNot Nothing Then pres.lg.FNADD(F.FiLgs)
         Try
             Mi.Move()
