@@ -1,6 +1,7 @@
 Option Compare Text
 Friend Class TSRCFrm
     Private Tn As TreeNode
+    Private rtry As Boolean = False
     Public Sub New(ByVal nd As TreeNode)
 
         ' この呼び出しはデザイナーで必要です。
@@ -68,6 +69,7 @@ Friend Class TSRCFrm
     End Sub
 
     Private Sub OKBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKBtn.Click
+        rtry = False
         Using Fbd As New FolderBrowserDialog
             Fbd.Description = "保存先を指定してください。"
             If Fbd.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
@@ -80,8 +82,10 @@ Friend Class TSRCFrm
                 End If
             End If
         End Using
-        ' The form closes even when the folder dialog is cancelled or nothing is copied.
-        Me.Close()
+        ' The form closes even when the folder dialog is cancelled.
+        If Not rtry Then
+            Me.Close()
+        End If
     End Sub
 
     Private Sub SRE(ByVal ps As String)
@@ -90,6 +94,7 @@ Friend Class TSRCFrm
         Dim Bind As New List(Of BItem)
         Me.GetSK(Tn, cs, Bind)
         If Bind.Count = 0 Then
+            rtry = True
             BaseM.MbxWar("世代指定　失敗", "対象ファイルの取得に失敗しました。指定し直してください。")
             Exit Sub
         End If
@@ -145,6 +150,7 @@ Friend Class TSRCFrm
         Dim Bind As New List(Of BItem)
         Me.GetSK(Tn, dstrt, dend, Bind)
         If Bind.Count = 0 Then
+            rtry = True
             BaseM.MbxWar("指定期間　取得失敗", "対象ファイルの取得に失敗しました。指定し直してください。")
             Exit Sub
         End If
