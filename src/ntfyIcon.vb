@@ -213,10 +213,12 @@ Partial Friend Class ntfyIcon
     ''' recorded. Stmr_Tick performs it.
     ''' </summary>
     Public Sub ApExit()
-        If sucDance Then
-            endDance = True
-            Return
-        End If
+        SyncLock Me
+            If sucDance Then
+                endDance = True
+                Return
+            End If
+        End SyncLock
         Application.Exit()
     End Sub
 #End Region
@@ -432,7 +434,7 @@ Partial Friend Class ntfyIcon
                 Ti = My.Resources.Resources._old_b0
                 Ti_A = My.Resources.Resources._old_aply
             End If
-            Me.ntfy.Icon = Ti
+            Me.ntfy.Icon = If(cactv, Ti_A, Ti)
             Me.BM.Visible = .BM
             Me.BMSpltr.Visible = .BM
             Me.BE.Visible = .Bsm
