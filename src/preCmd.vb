@@ -749,7 +749,7 @@ Friend Class SItem
   End Function
 
   Public Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
-    Return String.Compare(Me.nm, DirectCast(obj, SItem).ps, StringComparison.CurrentCultureIgnoreCase)
+    Return String.Compare(Me.ps, DirectCast(obj, SItem).ps, StringComparison.CurrentCultureIgnoreCase)
   End Function
 
 #End Region
