@@ -301,7 +301,7 @@ Friend Class BTFO
     ''' <summary>
     ''' Creates one folder. Returns 0 when created, 1 for &amp;H800700B7, and -1 after logging any
     ''' other failure. On a not-found or too-long error it retries after LDps, or after creating
-    ''' dr(ps) first.
+    ''' dr(ps) first unless ps is a drive root.
     ''' </summary>
     Private Function MD(ByVal ps As String) As Integer
         Try
@@ -314,7 +314,7 @@ Friend Class BTFO
                     If NativeMethods.LDps(ps) Then
                         Return MD(ps)
                     End If
-                    If MD(dr(ps)) >= 0 Then
+                    If Not IsRoot(ps) AndAlso MD(dr(ps)) >= 0 Then
                         Return MD(ps)
                     End If
             End Select
