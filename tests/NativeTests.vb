@@ -78,6 +78,28 @@ Public Class NativeTests
         Assert.False(File.Exists(b))
     End Sub
 
+    ' A folder on a drive that is not present (no Q under BT_VOLUMES) cannot be made: LCopy
+    ' reports the parent folder as not found instead of retrying it until the stack overflows.
+    <Fact>
+    Public Sub CopyToAMissingDriveFails()
+        Dim a As String = Path.Combine(tmp, "a.txt")
+        File.WriteAllText(a, "a")
+        Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Function() LSIO.LCopy(a, "Q:\bk\Docs\a.txt"))
+        Assert.Contains("フォルダ作成", ex.Message)
+        Assert.Contains(GetType(DirectoryNotFoundException).FullName, ex.Message)
+    End Sub
+
+    ' DelD empties a folder before it removes it, the Thumbs.db that GetFObjs leaves out as well.
+    <Fact>
+    Public Sub FolderWithAThumbnailCacheIsDeleted()
+        Dim d As String = Path.Combine(tmp, "d")
+        Directory.CreateDirectory(Path.Combine(d, "sub"))
+        File.WriteAllText(Path.Combine(d, "Thumbs.db"), "t")
+        File.WriteAllText(Path.Combine(d, "sub", "a.txt"), "a")
+        Assert.True(LSIO.DelD(d))
+        Assert.False(Directory.Exists(d))
+    End Sub
+
     ' A file created in a watched folder reaches WThread's Change event as a create (CR) of its path.
     <Fact>
     Public Sub AddedFileReachesWThreadAsAdd()
