@@ -301,7 +301,7 @@ Friend Class BTFO
     ''' <summary>
     ''' Creates one folder. Returns 0 when created, 1 for &amp;H800700B7, and -1 after logging any
     ''' other failure. On a not-found or too-long error it retries after LDps, or after creating
-    ''' dr(ps) first.
+    ''' dr(ps) first unless ps is a drive root.
     ''' </summary>
     Private Function MD(ByVal ps As String) As Integer
         Try
@@ -314,7 +314,7 @@ Friend Class BTFO
                     If NativeMethods.LDps(ps) Then
                         Return MD(ps)
                     End If
-                    If MD(dr(ps)) >= 0 Then
+                    If Not IsRoot(ps) AndAlso MD(dr(ps)) >= 0 Then
                         Return MD(ps)
                     End If
             End Select
@@ -714,9 +714,11 @@ ERR:
                 End If
             Case 1
                 preMBackF(bf, c.m.Pas, dmk)
+                Return 1
             Case 2
                 Mi.SetBlst(c.op.ID, Faction.MMov, c.b.Pas, c.m.Pas)
                 preMBackF(bf, c.m.Pas, dmk)
+                Return 2
             Case Else
                 preMBackF(bf, c.m.Pas, dmk)
                 Return -1
@@ -774,7 +776,7 @@ ERR:
                 preMBackD(bf, c.m.Pas, dmk)
                 Return 1
             Case 2
-                If Not preMBackD(bf, c.b.Pas, dmk) Then
+                If Not preMBackD(bf, c.m.Pas, dmk) Then
                     Return -1
                 End If
                 Mi.SetBlst(c.op.ID, Faction.MMov, ED(c.b.Pas), ED(c.m.Pas))
@@ -839,9 +841,11 @@ ERR:
                 End If
             Case 1
                 preMBackF(bf, c.m.Pas, dmk)
+                Return 1
             Case 2
                 Mi.SetBlst(c.op.ID, Faction.MRen, c.b.Pas, c.m.Pas)
                 preMBackF(bf, c.m.Pas, dmk)
+                Return 2
             Case Else
                 preMBackF(bf, c.m.Pas, dmk)
                 Return -1
@@ -900,7 +904,7 @@ ERR:
                 preMBackD(bf, c.m.Pas, dmk)
                 Return 1
             Case 2
-                If Not preMBackD(bf, c.b.Pas, dmk) Then
+                If Not preMBackD(bf, c.m.Pas, dmk) Then
                     Return -1
                 End If
                 Mi.SetBlst(c.op.ID, Faction.MRen, ED(c.b.Pas), ED(c.m.Pas))
