@@ -161,7 +161,7 @@ Public Class BaseMTests
     End Sub
 
     ''' <summary>
-    ''' Issue 2: the saved file keeps AppCnf's Japanese element names. Mono writes the names holding
+    ''' The saved file keeps AppCnf's Japanese element names. Mono writes the names holding
     ''' full-width punctuation (＆・。（）) in the _xFF08_ escape form, which reads back to the same name.
     ''' </summary>
     <Fact>
