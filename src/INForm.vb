@@ -27,9 +27,7 @@ Friend Class INForm
         Me.HlpPbx.Hide()
         Me.LSLnk.Hide()
         Me.CanBtn.Hide()
-        Dim oldBg As Image = Me.BackgroundImage
         Me.BackgroundImage = bgi()
-        If oldBg IsNot Nothing Then oldBg.Dispose()
         AddHandler Me.Paint, AddressOf INForm_Paint
         Me.Show()
         Me.Activate()
