@@ -274,7 +274,7 @@ Friend Class WThread
             If BaseM.Ac.WTEr Then
                 Dim lt As New LogItm(ex, "自動更新情報解析に失敗", _
                     "パス文字列取得に失敗しました。", _
-                    "p=" & (p.ToInt32 + 12).ToString & "sz=" & sz.ToString, wx.ToString)
+                    "p=" & (p.ToInt64 + 12).ToString & "sz=" & sz.ToString, wx.ToString)
                 BaseM.LogADD(lt)
             End If
             Return False
