@@ -2325,11 +2325,11 @@ Partial Public Class VupFrm
     ''' <summary>
     ''' Places a recovered file into the generation history of its folder. With no existing
     ''' generation, it goes to generation 1. The same time and size on NTFS count as already saved.
-    ''' When the history is full and every kept generation is newer, the file is treated as expired
-    ''' and not restored.
+    ''' Otherwise it goes right after the last generation that is not older, and the older ones move
+    ''' up one. When the history is full and every kept generation is as new or newer, the file is
+    ''' treated as expired and not restored.
     ''' </summary>
     Private Function mvskF(ByVal sf As SFinfo, ByVal b As BItem, ByVal tps As String, ByVal dd As Long, ByVal dbf As String) As Boolean
-        Dim lw As Long
         Dim tar As String = Psmk(sf, dr(tps), "世代管理(BT)")
         Dim sl As List(Of SItem) = BTFO.GetSKDrs(tar, nm(tps))
         If sl.Count = 0 Then Return LMove(b.Pas, Cmb(tar, SetSKC(1), nm(tps)))
@@ -2340,10 +2340,9 @@ Partial Public Class VupFrm
                 Return True
             End If
             If b.lwd > si.lwd Then Exit For
-            lw = si.lwd
-            sc = si.sc
+            sc = si.sc + 1
         Next
-        If sc = sf.SK AndAlso b.lwd < lw Then
+        If sc > sf.SK Then
             SAJ(tps & "(" & ToStrDt(b.lwd) & ") は保存期間を終了したデータです。")
             Return False
         End If

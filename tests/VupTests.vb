@@ -214,6 +214,40 @@ Public Class VupTests
         Assert.Equal("b", File.ReadAllText(Path.Combine(mv, "バックアップ(BT)", "b.txt")))
     End Sub
 
+    ' A drive-root target (E:\ under BT_VOLUMES) with generations: a recycle-bin copy of a.txt,
+    ' older than generation 1 and newer than generation 2, is put back between them.
+    <Fact>
+    Public Sub Upgrade1040PutsRecoveredFileBetweenItsGenerations()
+        WriteOld("1.0.4.0")
+        Environment.SetEnvironmentVariable("BT_VOLUMES", Path.Combine(tmp, "vols"))
+        Directory.CreateDirectory(Path.Combine(tmp, "vols", "E"))
+        Dim so As VupFrm.SaokCnf_o1040 = xload(GetType(VupFrm.SaokCnf_o1040), Scfil)
+        so.ALst(0).pas = "E:\" : so.ALst(0).root = "E:\"
+        xsave(so, GetType(VupFrm.SaokCnf_o1040), Scfil)
+        Dim sk As String = Path.Combine(dst, "docs", "世代管理(BT)")
+        For Each g In {"＜BT001＞|new|10", "＜BT002＞|old|1"}
+            Dim v() As String = g.Split("|"c)
+            Directory.CreateDirectory(Path.Combine(sk, v(0)))
+            File.WriteAllText(Path.Combine(sk, v(0), "a.txt"), v(1))
+            File.SetLastWriteTime(Path.Combine(sk, v(0), "a.txt"), New Date(2011, 3, CInt(v(2))))
+        Next
+        Dim rb As String = Path.Combine(dst, "docs", "バックアップ(BT)", "$RECYCLE.BIN", "S-1-5-21-7")
+        Directory.CreateDirectory(rb)
+        WriteI(Path.Combine(rb, "$IK3X9Q2.txt"), "E:\a.txt", New Date(2011, 3, 6))
+        File.WriteAllText(Path.Combine(rb, "$RK3X9Q2.txt"), "mid")
+        File.SetLastWriteTime(Path.Combine(rb, "$RK3X9Q2.txt"), New Date(2011, 3, 5))
+
+        Try
+            Using f As New VupFrm
+                Assert.Equal(DialogResult.Yes, Drive(f, New List(Of String)))
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("BT_VOLUMES", Nothing)
+        End Try
+
+        Assert.Equal({"new", "mid", "old"}, {"＜BT001＞", "＜BT002＞", "＜BT003＞"}.Select(Function(g) File.ReadAllText(Path.Combine(sk, g, "a.txt"))))
+    End Sub
+
     ' Settings newer than the program: nothing is converted, the files are moved aside into a
     ' folder named after the version, an error box says so, and the answer is No (the start ends).
     <Fact>
