@@ -1460,6 +1460,8 @@ Partial Public Class VupFrm
                         Return False
                 End Select
             Loop
+            ' A group left in nmlst without a cancel is one whose folder or move failed.
+            If nmlst.Count > 0 AndAlso Not BW_c() Then ErJ("世代管理ファイル名の変更に失敗しました。") : Return False
             If j > 0 Then AJ(j.ToString & " 件のファイルを変換しました。")
         Else
             Rep(p * 44, "変換対象なし")
