@@ -31,6 +31,7 @@ Public Class VupTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", xdg)
+        Environment.SetEnvironmentVariable("BT_VOLUMES", Nothing)
         Directory.Delete(tmp, True)
     End Sub
 
@@ -237,13 +238,9 @@ Public Class VupTests
         File.WriteAllText(Path.Combine(rb, "$RK3X9Q2.txt"), "mid")
         File.SetLastWriteTime(Path.Combine(rb, "$RK3X9Q2.txt"), New Date(2011, 3, 5))
 
-        Try
-            Using f As New VupFrm
-                Assert.Equal(DialogResult.Yes, Drive(f, New List(Of String)))
-            End Using
-        Finally
-            Environment.SetEnvironmentVariable("BT_VOLUMES", Nothing)
-        End Try
+        Using f As New VupFrm
+            Assert.Equal(DialogResult.Yes, Drive(f, New List(Of String)))
+        End Using
 
         Assert.Equal({"new", "mid", "old"}, {"＜BT001＞", "＜BT002＞", "＜BT003＞"}.Select(Function(g) File.ReadAllText(Path.Combine(sk, g, "a.txt"))))
     End Sub
